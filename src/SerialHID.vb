@@ -560,7 +560,7 @@ CloseForm:
         Log.logMsg(TraceLevel.Error, "SerialHID.OnWriteTimeout FindTheHid [" & success.ToString & "].")
         If success Then
             frmMain.setOnLineLed(-1)
-            frmConnectCounter.status = twoStatusTypes.cONNECTED
+            frmConnectCounter.status = onLineStatus.onLine
             Log.logMsg(TraceLevel.Error, "SerialHID.OnWriteTimeout set on line")
             SendOutputReports(StrToByteArray(":" & vbCr))
             Log.logMsg(TraceLevel.Error, "SerialHID.OnWriteTimeout CMD_SYNC sent")
