@@ -385,7 +385,8 @@ Public Class frmConnectCounter
 
     Private Sub btnContinue_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnContinue.Click
         ' The form is only hidden, not closed. The status stays 0, so sendCMD_OnLine will refuse
-        ' commands.
+        ' commands. Ending the dialog through DialogResult re-enables the main window under Mono too.
+        DialogResult = DialogResult.Cancel
         Visible = False
 
         Log.logMsg(3, "CON: continue OFF LINE")
@@ -394,6 +395,7 @@ Public Class frmConnectCounter
     Private Sub tmrVisible_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrVisible.Tick
         ' One-shot: the result message stays visible for one interval before the form hides.
         tmrVisible.Enabled = False
+        DialogResult = DialogResult.OK
         Visible = False
     End Sub
 

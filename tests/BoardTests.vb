@@ -1,0 +1,114 @@
+Imports System.Reflection
+
+''' <summary>
+''' The main window's jobs on the stand-in board.
+''' </summary>
+Public Class BoardTests
+
+    <Fact>
+    Public Sub Connect_NamesTheBoard_AndPutsTheMainWindowOnLine()
+        Dim board As Process = StartBoard("FC5")
+        Try
+            OnUiThread(Sub()
+                           FreshSettings()
+                           Dim connect As frmConnectCounter = Global.FCx.My.Forms.frmConnectCounter
+                           Dim message As String = Nothing
+                           [When](Function() connect.lblMessage.Text <> "Please wait ...", Sub() message = connect.lblMessage.Text)
+                           Dim main As frmMain = StartProgram()
+                           Assert.Equal("FC5 interface found.", message)
+                           Assert.Equal("01.01", versionFW)
+                           Assert.Equal("On Line [FC5]", main.tssOnLine.Text)
+                           Assert.Equal("FC5 Frequency Counter", main.Text)
+                           Assert.True(main.btnPrescaler.Enabled AndAlso main.btnChangeVolt.Enabled)
+                       End Sub)
+        Finally
+            StopBoard(board)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LiveDisplay_ShowsEachReading()
+        Dim board As Process = StartBoard("HF", "14250000", "-12.37", "900")
+        Try
+            OnUiThread(Sub()
+                           FreshSettings()
+                           Dim main As frmMain = StartProgram()
+                           Assert.True(WaitFor(Function() main.lblFrequency.Text = "14,250,000"))
+                           Assert.Equal(" [HF] ", main.gbChannel.Text)
+                           Assert.Equal("-12.3", main.lblVin.Text)
+                           Assert.Equal("dBm", main.lblVoltMode.Text)
+                       End Sub)
+        Finally
+            StopBoard(board)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GateAndSignal_SwitchTheBoardsChannelAndUnit()
+        Dim board As Process = StartBoard("VHF", "145500000", "1.5")
+        Try
+            OnUiThread(Sub()
+                           FreshSettings()
+                           Dim main As frmMain = StartProgram()
+                           Assert.True(WaitFor(Function() main.gbChannel.Text = " [HF] "))
+                           main.btnPrescaler.PerformClick()
+                           Assert.True(WaitFor(Function() main.gbChannel.Text = " [VHF] "))
+                           Assert.Equal("145,500,00", main.lblFrequency.Text)
+                           main.btnChangeVolt.PerformClick()
+                           Assert.True(WaitFor(Function() main.lblVoltMode.Text = "Vpeak"))
+                           Assert.Equal("1.500", main.lblVin.Text)
+                       End Sub)
+        Finally
+            StopBoard(board)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionLost_WhenTheBoardIsGone_TheMainWindowGoesOffLine()
+        Dim board As Process = StartBoard("2CH")
+        OnUiThread(Sub()
+                       FreshSettings()
+                       Dim main As frmMain = StartProgram()
+                       Assert.Equal("On Line [2CH]", main.tssOnLine.Text)
+                       StopBoard(board)
+                       main.btnPrescaler.PerformClick()
+                       Assert.Contains("[0] Connection lost.", Boxes)
+                       Assert.Equal("Off Line", main.tssOnLine.Text)
+                       Assert.False(main.btnPrescaler.Enabled OrElse main.btnChangeVolt.Enabled)
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DeviceChangeNotice_WhileOffLine_ConnectsOnceTheBoardIsBack()
+        Dim board As Process = Nothing
+        Try
+            OnUiThread(Sub()
+                           FreshSettings()
+                           Dim main As frmMain = StartProgram()
+                           Assert.Equal("Off Line", main.tssOnLine.Text)
+                           board = StartBoard("FC4")
+                           Dim notice() As Object = {Message.Create(main.Handle, 537, New IntPtr(&H7), IntPtr.Zero)}
+                           GetType(frmMain).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(main, notice)
+                           Assert.Equal("On Line [FC4]", main.tssOnLine.Text)
+                           Assert.True(main.btnPrescaler.Enabled AndAlso main.btnChangeVolt.Enabled)
+                       End Sub)
+        Finally
+            If board IsNot Nothing Then StopBoard(board)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BoardId_NamesEachBoardTypeAndReadsItsVersion()
+        OnUiThread(Sub()
+                       Dim connect As frmConnectCounter = Global.FCx.My.Forms.frmConnectCounter
+                       For Each board In {({"FC3", "HF", ""}), ({"FC3_VHF", "VHF", ""}), ({"FC3_2CH", "2CH", ""}), ({"FC4", "FC4", "00"}), ({"FC5", "FC5", "00"})}
+                           Assert.True(connect.testFCxID(":" & board(2) & "99 ID " & board(0).PadRight(10) & " 02.07"))
+                           Assert.Equal(board(1), connect.boardDesc)
+                           Assert.Equal("02.07", versionFW)
+                       Next
+                       Assert.False(connect.testFCxID(":99 ID FC9        01.01"))
+                       Assert.Equal(0, connect.status)
+                   End Sub)
+    End Sub
+
+End Class
