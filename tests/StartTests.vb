@@ -39,4 +39,21 @@ Public Class StartTests
                    End Sub)
     End Sub
 
+    <Fact>
+    Public Sub FileExit_StoresTheWindowPlace_ThatTheNextStartUses()
+        OnUiThread(Sub()
+                       FreshSettings()
+                       Dim main As frmMain = StartProgram()
+                       main.Location = New Point(40, 50)
+                       main.Size = New Size(620, 310)
+                       main.tsmExit.PerformClick()
+                       Assert.True(main.IsDisposed)
+                   End Sub)
+        OnUiThread(Sub()
+                       Dim main As frmMain = StartProgram()
+                       Assert.Equal(New Point(40, 50), main.Location)
+                       Assert.Equal(New Size(620, 310), main.Size)
+                   End Sub)
+    End Sub
+
 End Class
