@@ -172,10 +172,10 @@ Public Class frmMain
         ' channel caption.
         If frmConnectCounter.status = 0 Then Return
         bufferRX = frmConnectCounter.sendAndReceiveBuffer(":32" & vbCr, 11)
-        ' The 11-byte reply carries the two channel offsets as little-endian Int32s, in bytes 3 to
-        ' 6 and 7 to 10.
-        freqOffset(0) = System.BitConverter.ToInt32(bufferRX, 3)
-        freqOffset(1) = System.BitConverter.ToInt32(bufferRX, 7)
+        ' The reply carries the two channel offsets as little-endian Int32s after the board's lead
+        ' bytes, at FC_BufferOffset + 1 and + 5, as frmSetUp.getAdjData reads them.
+        freqOffset(0) = System.BitConverter.ToInt32(bufferRX, FC_BufferOffset(frmConnectCounter.boardType) + 1)
+        freqOffset(1) = System.BitConverter.ToInt32(bufferRX, FC_BufferOffset(frmConnectCounter.boardType) + 5)
 
     End Sub
     '-- Find out if the software is already running

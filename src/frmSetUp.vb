@@ -11,6 +11,7 @@ Public Class frmSetUp
     Dim myPortName As String = "COM1"
     Dim openSet As Boolean
     Dim tempView As Integer
+    Dim checkedCellText As String
 
     ' Font and Color Dialogs
     Dim fontDlg As New FontDialog
@@ -954,6 +955,15 @@ Public Class frmSetUp
         CleanInputNumber = System.Text.RegularExpressions.Regex.Replace(str, "[a-zA-Z\b\s-.,]", "")
     End Function
 
+    ''' <summary>
+    ''' Mono's grid commits the text it read before CellValidating ran, so the checked text is put
+    ''' in the cell once the edit has ended.
+    ''' </summary>
+    Private Sub DataGridView1_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellEndEdit
+        If checkedCellText IsNot Nothing Then DataGridView1(e.ColumnIndex, e.RowIndex).Value = checkedCellText
+        checkedCellText = Nothing
+    End Sub
+
     Private Sub DataGridView1_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles DataGridView1.CellValidating
         Dim field As DataGridViewCell
         Dim cntrl As Control
@@ -987,6 +997,7 @@ Public Class frmSetUp
                 Else
                     cntrl.Text = CStr(0)
                 End If
+                checkedCellText = cntrl.Text
 
                 ' Any edit to frequency or 0dB invalidates the segment stored on this row.
                 DataGridView1.Rows(e.RowIndex).Cells(COL_SLOPE).Value = 0
