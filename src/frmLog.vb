@@ -4,11 +4,14 @@
 ''' </summary>
 Public Class frmLog
 
-    Private Sub frmLog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    ''' <summary>
+    ''' Lines are listed while the window exists.
+    ''' </summary>
+    Private Sub frmLog_HandleCreated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.HandleCreated
         AddHandler Log.logMsgEvt, AddressOf addLine
     End Sub
 
-    Private Sub frmLog_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmLog_HandleDestroyed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.HandleDestroyed
         RemoveHandler Log.logMsgEvt, AddressOf addLine
     End Sub
 

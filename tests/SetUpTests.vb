@@ -167,4 +167,79 @@ Public Class SetUpTests
                     End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Appearance_SaveStoresFontsAndColours_AndTheRestartedProgramShowsThem()
+        WithProgram(Nothing, Sub(main)
+                                 InSetUp(main, Sub(s)
+                                                   s.tcSetUp.SelectedTab = s.tbpAppearance
+                                                   s.lblFontFreq.Font = New Font("DejaVu Sans", 30, FontStyle.Bold)
+                                                   s.lblFontFreq.ForeColor = Color.Red
+                                                   s.lblChannel.Font = New Font("DejaVu Sans", 12, FontStyle.Italic)
+                                                   s.lblChannel.ForeColor = Color.Blue
+                                                   s.lblFontFreq.BackColor = Color.Yellow
+                                                   s.lblFontVolt.BackColor = Color.Yellow
+                                                   s.btnSave.PerformClick()
+                                               End Sub)
+                             End Sub)
+        Assert.True(Restarted)
+        OnUiThread(Sub()
+                       Dim main As frmMain = StartProgram()
+                       Assert.Equal({"DejaVu Sans", "30", "Bold", "60"}, {main.lblFrequency.Font.Name, CStr(main.lblFrequency.Font.Size), main.lblFrequency.Font.Style.ToString(), CStr(main.lblFrequency.Height)})
+                       Assert.Equal({Color.Red.ToArgb(), Color.Yellow.ToArgb(), Color.Yellow.ToArgb()}, {main.lblFrequency.ForeColor.ToArgb(), main.lblFrequency.BackColor.ToArgb(), main.gbChannel.BackColor.ToArgb()})
+                       Assert.Equal({"12", "Italic", CStr(Color.Blue.ToArgb())}, {CStr(main.gbChannel.Font.Size), main.gbChannel.Font.Style.ToString(), CStr(main.gbChannel.ForeColor.ToArgb())})
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DebugTab_SaveStoresItsValues_AndDefaultWipesAllSettings()
+        Dim logFolder As String = Nothing
+        OnUiThread(Sub()
+                       logFolder = FreshSettings()
+                       registryWrite("Main", "Debug", True)
+                       InSetUp(StartProgram(), Sub(s)
+                                                   s.tcSetUp.SelectedTab = s.tbpDebug
+                                                   s.nudDataCollect.Value = 250
+                                                   s.chbAutoConnect.Checked = False
+                                                   s.cbEnableLog.Checked = True
+                                                   s.txtLogPath.Text = logFolder & "/"
+                                                   s.btnSave.PerformClick()
+                                               End Sub)
+                   End Sub)
+        Assert.True(Restarted)
+        Assert.Equal({"250", "False", "True", logFolder & "/"}, {CStr(registryRead("UsbPort", "DataCollect", 0)), CStr(registryRead("UsbPort", "AutoConnect", True)), CStr(registryRead("Main", "EnableDebugLog", False)), CStr(registryRead("Main", "DebugLogPath", ""))})
+        OnUiThread(Sub()
+                       InSetUp(StartProgram(), Sub(s)
+                                                   s.tcSetUp.SelectedTab = s.tbpDebug
+                                                   s.btnDefault.PerformClick()
+                                               End Sub)
+                   End Sub)
+        Assert.True(Restarted)
+        Assert.Contains("Default values will be restored and application restarted." & vbCr & "Please confirm.", Boxes)
+        Assert.Null(registryRead("Main", "Debug", Nothing))
+        Assert.Null(registryRead("UsbPort", "DataCollect", Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub SetUpWithCtrl_TurnsDebugModeOn_AndExitSavesNothing()
+        WithProgram(Nothing, Sub(main)
+                                 registryWrite("Main", "EnableDebugLog", True)
+                                 Process.Start("xdotool", "search --name ""Frequency Counter"" windowfocus --sync keydown ctrl").WaitForExit()
+                                 Try
+                                     Assert.True(WaitFor(Function() Control.ModifierKeys = Keys.Control, 5000))
+                                     InSetUp(main, Sub(s)
+                                                       Process.Start("xdotool", "keyup ctrl").WaitForExit()
+                                                       s.tcSetUp.SelectedTab = s.tbpDebug
+                                                       s.nudDataCollect.Value = 300
+                                                       s.btnExit.PerformClick()
+                                                   End Sub)
+                                 Finally
+                                     Process.Start("xdotool", "keyup ctrl").WaitForExit()
+                                 End Try
+                                 Assert.True(Log.flagDebug)
+                                 Assert.True(CBool(registryRead("Main", "Debug", False)))
+                                 Assert.True(Global.FCx.My.Forms.frmLog.Visible)
+                                 Assert.Null(registryRead("UsbPort", "DataCollect", Nothing))
+                             End Sub)
+    End Sub
+
 End Class

@@ -82,10 +82,11 @@ Module Ui
             connect.comm.comStopContinuosRxData()
             connect.comm.comCloseCommunications()
         End If
+        Log.flagDebug = False
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Close()
             f.Dispose()
         Next
-        Log.flagDebug = False
     End Sub
 
     ''' <summary>
