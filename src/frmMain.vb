@@ -105,7 +105,7 @@ Public Class frmMain
         Dim colorFreq, colorVin, colorVoltMode, colorChannel, colorBack As Color
 
         fontFreq = setFont(registryRead("Status", "FreqFont", "Terminator Two;48;0"))
-        colorFreq = Color.FromArgb(registryRead("Status", "FreqColor", 0))
+        colorFreq = Color.FromArgb(registryRead("Status", "FreqColor", Color.Black.ToArgb))
         colorBack = Color.FromArgb(registryRead("Status", "BackColor", SystemColors.Control.ToArgb))
         lblFrequency.Font = fontFreq
         ' The height is the point size plus a fixed margin, so a 48 pt font gives a label 78
@@ -115,7 +115,7 @@ Public Class frmMain
         lblFrequency.BackColor = colorBack
 
         fontVin = setFont(registryRead("Status", "VoltFont", "Terminator Two;48;0"))
-        colorVin = Color.FromArgb(registryRead("Status", "VoltColor", 0))
+        colorVin = Color.FromArgb(registryRead("Status", "VoltColor", Color.Black.ToArgb))
         Dim measureString As Size
         ' The width is measured from "0.000", so it fits a volt reading in that format.
         measureString = TextRenderer.MeasureText("0.000", fontVin)
@@ -128,7 +128,7 @@ Public Class frmMain
         lblVin.BackColor = colorBack
 
         fontVoltMode = setFont(registryRead("Status", "VoltModeFont", "Tahoma;16;0"))
-        colorVoltMode = Color.FromArgb(registryRead("Status", "VoltModeColor", 0))
+        colorVoltMode = Color.FromArgb(registryRead("Status", "VoltModeColor", Color.Black.ToArgb))
         lblVoltMode.Font = fontVoltMode
         lblVoltMode.ForeColor = colorVoltMode
         ' This centres the mode label on lblVin, so lblVin's height and width must be set before
@@ -138,7 +138,7 @@ Public Class frmMain
         lblVoltMode.BackColor = colorBack
 
         fontChannel = setFont(registryRead("Status", "ChannelFont", "Tahoma;16;0"))
-        colorChannel = Color.FromArgb(registryRead("Status", "ChannelColor", 0))
+        colorChannel = Color.FromArgb(registryRead("Status", "ChannelColor", Color.Black.ToArgb))
         gbChannel.Font = fontChannel
         gbChannel.ForeColor = colorChannel
         gbChannel.BackColor = colorBack

@@ -2,17 +2,23 @@ Public Class LogTests
 
     <Fact>
     Public Sub DebugMode_SendsEachLoggedLineToTheLogFileAndTheLogWindow()
-        OnUiThread(Sub()
-                       Dim folder As String = FreshSettings()
-                       registryWrite("Main", "Debug", True)
-                       registryWrite("Main", "EnableDebugLog", True)
-                       StartProgram()
-                       Dim window As frmLog = Global.FCx.My.Forms.frmLog
-                       Assert.True(window.Visible)
-                       Log.logMsg(0, "a line from the test")
-                       Assert.True(WaitFor(Function() window.lstLog.Items.Cast(Of String)().Any(Function(l) l.EndsWith(" 0: a line from the test"))))
-                       Assert.Contains(" 0: a line from the test", IO.File.ReadAllText(IO.Path.Combine(folder, DEBUG_LOG_FILENAME)))
-                   End Sub)
+        Dim board As Process = StartBoard("HF")
+        Try
+            OnUiThread(Sub()
+                           Dim folder As String = FreshSettings()
+                           registryWrite("Main", "Debug", True)
+                           registryWrite("Main", "EnableDebugLog", True)
+                           StartProgram()
+                           Dim window As frmLog = Global.FCx.My.Forms.frmLog
+                           Assert.True(window.Visible)
+                           Assert.Equal("Port in use: HID", window.lblPort.Text)
+                           Log.logMsg(0, "a line from the test")
+                           Assert.True(WaitFor(Function() window.lstLog.Items.Cast(Of String)().Any(Function(l) l.EndsWith(" 0: a line from the test"))))
+                           Assert.Contains(" 0: a line from the test", IO.File.ReadAllText(IO.Path.Combine(folder, DEBUG_LOG_FILENAME)))
+                       End Sub)
+        Finally
+            StopBoard(board)
+        End Try
     End Sub
 
     <Fact>
