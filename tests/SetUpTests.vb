@@ -77,37 +77,39 @@ Public Class SetUpTests
 
     <Fact>
     Public Sub UpdateCounter_WritesGateAndOffsets_AndTheMainWindowShowsTheOffset()
-        WithProgram({"FC5"}, Sub(main)
-                                 InSetUp(main, Sub(s)
-                                                   s.tcSetUp.SelectedTab = s.tbpFrequencyCounter
-                                                   s.nudTmrAdj1.Value = 3
-                                                   s.nudTmrAdj2.Value = -20
-                                                   s.nudFreqOffsetA.Value = 1500
-                                                   s.nudFreqOffsetB.Value = -250
-                                                   s.btnUpdateLCD_1.PerformClick()
-                                                   s.btnExit.PerformClick()
-                                               End Sub)
-                                 Assert.True(WaitFor(Function() main.gbChannel.Text = " [HF] [Offset 1,500] "))
-                                 InSetUp(main, Sub(s)
-                                                   Assert.Equal({3D, -20D, 1500D, -250D}, {s.nudTmrAdj1.Value, s.nudTmrAdj2.Value, s.nudFreqOffsetA.Value, s.nudFreqOffsetB.Value})
-                                                   s.tcSetUp.SelectedTab = s.tbpFrequencyCounter
-                                                   s.btnFreqOffsetClearA.PerformClick()
-                                                   s.btnFreqOffsetClearB.PerformClick()
-                                                   s.btnGateTimeClear.PerformClick()
-                                                   Assert.Equal({-1D, -20D, 0D, 0D}, {s.nudTmrAdj1.Value, s.nudTmrAdj2.Value, s.nudFreqOffsetA.Value, s.nudFreqOffsetB.Value})
-                                                   s.btnExit.PerformClick()
-                                               End Sub)
-                             End Sub)
+        WithProgram({"HF"}, Sub(main)
+                                InSetUp(main, Sub(s)
+                                                  s.tcSetUp.SelectedTab = s.tbpFrequencyCounter
+                                                  s.nudTmrAdj1.Value = 3
+                                                  s.nudTmrAdj2.Value = -20
+                                                  s.nudFreqOffsetA.Value = 1500
+                                                  s.nudFreqOffsetB.Value = -250
+                                                  s.btnUpdateLCD_1.PerformClick()
+                                                  s.btnExit.PerformClick()
+                                              End Sub)
+                                Assert.True(WaitFor(Function() main.gbChannel.Text = " [HF] [Offset 1,500] "))
+                                InSetUp(main, Sub(s)
+                                                  Assert.Equal({3D, -20D, 1500D, -250D}, {s.nudTmrAdj1.Value, s.nudTmrAdj2.Value, s.nudFreqOffsetA.Value, s.nudFreqOffsetB.Value})
+                                                  s.tcSetUp.SelectedTab = s.tbpFrequencyCounter
+                                                  s.btnFreqOffsetClearA.PerformClick()
+                                                  s.btnFreqOffsetClearB.PerformClick()
+                                                  s.btnGateTimeClear.PerformClick()
+                                                  Assert.Equal({0D, 0D, 0D, 0D}, {s.nudTmrAdj1.Value, s.nudTmrAdj2.Value, s.nudFreqOffsetA.Value, s.nudFreqOffsetB.Value})
+                                                  s.btnExit.PerformClick()
+                                              End Sub)
+                            End Sub)
     End Sub
 
     <Fact>
-    Public Sub GateTime_IsSentWithItsBias()
-        WithProgram({"FC4"}, Sub(main)
+    Public Sub GateTime_IsSentWithItsBias_AndDefaultsOnAnFC5()
+        WithProgram({"FC5"}, Sub(main)
                                  InSetUp(main, Sub(s)
                                                    s.tcSetUp.SelectedTab = s.tbpFrequencyCounter
                                                    s.nudTmrAdj1.Value = -5
                                                    s.nudTmrAdj2.Value = 50
                                                    s.btnUpdateLCD_1.PerformClick()
+                                                   s.btnGateTimeClear.PerformClick()
+                                                   Assert.Equal({-1D, -20D}, {s.nudTmrAdj1.Value, s.nudTmrAdj2.Value})
                                                    s.btnExit.PerformClick()
                                                End Sub)
                                  Dim connect As frmConnectCounter = Global.FCx.My.Forms.frmConnectCounter

@@ -1,5 +1,6 @@
-' Stand-in for the Windows file API (kernel32 CreateFile) on HID devices, which this platform
-' lacks: see README. A device path is opened as a FileStream, whose handle is handed on.
+' Stand-in for the Windows HID API, which this platform lacks (here its file part, kernel32
+' CreateFile on a device path): see README. A device path is opened as a FileStream, whose handle
+' is handed on.
 Imports Microsoft.Win32.SafeHandles
 
 Public NotInheritable Class FileIO

@@ -1,6 +1,6 @@
-' Stand-in for the Windows device management API (setupapi.dll, user32 notifications), which this
-' platform lacks: see README. The HID devices are the entries of one folder, FCX_HID_DIR, else
-' fcx-hid in the temp folder.
+' Stand-in for the Windows HID API, which this platform lacks (here its device management part,
+' setupapi.dll and the device notices): see README. The HID devices are the entries of one folder,
+' FCX_HID_DIR, else fcx-hid in the temp folder.
 Public Class HidDeviceManagement
 
     Public Shared ReadOnly Property DeviceFolder() As String
