@@ -28,39 +28,27 @@ Public Class BoardTests
 
     <Fact>
     Public Sub LiveDisplay_ShowsEachReading()
-        Dim board As Process = StartBoard("HF", "14250000", "-12.37", "900")
-        Try
-            OnUiThread(Sub()
-                           FreshSettings()
-                           Dim main As frmMain = StartProgram()
-                           Assert.True(WaitFor(Function() main.lblFrequency.Text = "14,250,000"))
-                           Assert.Equal(" [HF] ", main.gbChannel.Text)
-                           Assert.Equal("-12.3", main.lblVin.Text)
-                           Assert.Equal("dBm", main.lblVoltMode.Text)
-                       End Sub)
-        Finally
-            StopBoard(board)
-        End Try
+        WithProgram({"HF", "14250000", "-12.37", "900"},
+                    Sub(main)
+                        Assert.True(WaitFor(Function() main.lblFrequency.Text = "14,250,000"))
+                        Assert.Equal(" [HF] ", main.gbChannel.Text)
+                        Assert.Equal("-12.3", main.lblVin.Text)
+                        Assert.Equal("dBm", main.lblVoltMode.Text)
+                    End Sub)
     End Sub
 
     <Fact>
     Public Sub GateAndSignal_SwitchTheBoardsChannelAndUnit()
-        Dim board As Process = StartBoard("VHF", "145500000", "1.5")
-        Try
-            OnUiThread(Sub()
-                           FreshSettings()
-                           Dim main As frmMain = StartProgram()
-                           Assert.True(WaitFor(Function() main.gbChannel.Text = " [HF] "))
-                           main.btnPrescaler.PerformClick()
-                           Assert.True(WaitFor(Function() main.gbChannel.Text = " [VHF] "))
-                           Assert.Equal("145,500,00", main.lblFrequency.Text)
-                           main.btnChangeVolt.PerformClick()
-                           Assert.True(WaitFor(Function() main.lblVoltMode.Text = "Vpeak"))
-                           Assert.Equal("1.500", main.lblVin.Text)
-                       End Sub)
-        Finally
-            StopBoard(board)
-        End Try
+        WithProgram({"VHF", "145500000", "1.5"},
+                    Sub(main)
+                        Assert.True(WaitFor(Function() main.gbChannel.Text = " [HF] "))
+                        main.btnPrescaler.PerformClick()
+                        Assert.True(WaitFor(Function() main.gbChannel.Text = " [VHF] "))
+                        Assert.Equal("145,500,00", main.lblFrequency.Text)
+                        main.btnChangeVolt.PerformClick()
+                        Assert.True(WaitFor(Function() main.lblVoltMode.Text = "Vpeak"))
+                        Assert.Equal("1.500", main.lblVin.Text)
+                    End Sub)
     End Sub
 
     <Fact>

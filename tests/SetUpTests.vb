@@ -21,21 +21,6 @@ Public Class SetUpTests
         main.tsmSetUp.PerformClick()
     End Sub
 
-    ''' <summary>
-    ''' Runs test on a started program, with the board of the given arguments, if any.
-    ''' </summary>
-    Private Shared Sub WithProgram(ByVal boardArgs() As String, ByVal test As Action(Of frmMain))
-        Dim board As Process = If(boardArgs Is Nothing, Nothing, StartBoard(boardArgs))
-        Try
-            OnUiThread(Sub()
-                           FreshSettings()
-                           test(StartProgram())
-                       End Sub)
-        Finally
-            If board IsNot Nothing Then StopBoard(board)
-        End Try
-    End Sub
-
     Private Shared Function Row(ByVal grid As DataGridView, ByVal index As Integer) As String
         Return String.Join("|", grid.Rows(index).Cells.Cast(Of DataGridViewCell)().Skip(1).Select(Function(c) CStr(c.FormattedValue)))
     End Function

@@ -138,6 +138,21 @@ Module Ui
     End Function
 
     ''' <summary>
+    ''' Runs test on a started program, with the board of the given arguments, if any.
+    ''' </summary>
+    Sub WithProgram(ByVal boardArgs() As String, ByVal test As Action(Of frmMain))
+        Dim board As Process = If(boardArgs Is Nothing, Nothing, StartBoard(boardArgs))
+        Try
+            OnUiThread(Sub()
+                           FreshSettings()
+                           test(StartProgram())
+                       End Sub)
+        Finally
+            If board IsNot Nothing Then StopBoard(board)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Starts the stand-in board with stubs/board.sh, and waits until its pty is in the folder.
     ''' </summary>
     Function StartBoard(ByVal ParamArray args() As String) As Process
