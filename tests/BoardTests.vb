@@ -27,6 +27,29 @@ Public Class BoardTests
     End Sub
 
     <Fact>
+    Public Sub Retry_FindsABoardPluggedInAfterTheFirstSearch()
+        Dim board As Process = Nothing
+        Try
+            OnUiThread(Sub()
+                           FreshSettings()
+                           Dim connect As frmConnectCounter = Global.FCx.My.Forms.frmConnectCounter
+                           [When](Function() connect.btnContinue.Visible,
+                                  Sub()
+                                      board = StartBoard("FC4")
+                                      CType(connect.Controls("btnRetry"), Button).PerformClick()
+                                  End Sub)
+                           Dim main As frmMain = Global.FCx.My.Forms.frmMain
+                           main.Show()
+                           Assert.Equal("FC4 interface found.", connect.lblMessage.Text)
+                           Assert.Equal(20, connect.ProgressBar1.Value)
+                           Assert.Equal("On Line [FC4]", main.tssOnLine.Text)
+                       End Sub)
+        Finally
+            If board IsNot Nothing Then StopBoard(board)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LiveDisplay_ShowsEachReading()
         WithProgram({"HF", "14250000", "-12.37", "900"},
                     Sub(main)
