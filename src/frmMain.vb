@@ -542,6 +542,7 @@ Public Class frmMain
                                 If frmConnectCounter.status = 2 Then
                                     setOnLineLed(2)
                                     enableButtons(True)
+                                    frmConnectCounter.startContinuosRxData(500)
                                     logMsg(0, "MAIN: force to restore view.")
                                     logTitle("Restore Connection executed")
                                 Else

@@ -97,11 +97,12 @@ Public Class BoardTests
                            FreshSettings()
                            Dim main As frmMain = StartProgram()
                            Assert.Equal("Off Line", main.tssOnLine.Text)
-                           board = StartBoard("FC4")
+                           board = StartBoard("FC4", "14250000")
                            Dim notice() As Object = {Message.Create(main.Handle, 537, New IntPtr(&H7), IntPtr.Zero)}
                            GetType(frmMain).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(main, notice)
                            Assert.Equal("On Line [FC4]", main.tssOnLine.Text)
                            Assert.True(main.btnPrescaler.Enabled AndAlso main.btnChangeVolt.Enabled)
+                           Assert.True(WaitFor(Function() main.lblFrequency.Text = "14,250,000"), "no reading after the reconnection")
                        End Sub)
         Finally
             If board IsNot Nothing Then StopBoard(board)
