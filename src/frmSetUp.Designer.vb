@@ -177,7 +177,6 @@ Partial Class frmSetUp
         Me.nudDataCollect.Name = "nudDataCollect"
         Me.nudDataCollect.Size = New System.Drawing.Size(56, 21)
         Me.nudDataCollect.TabIndex = 13
-        Me.nudDataCollect.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.nudDataCollect.ThousandsSeparator = True
         Me.nudDataCollect.Value = New Decimal(New Integer() {250, 0, 0, 0})
         '
@@ -409,7 +408,6 @@ Partial Class frmSetUp
         Me.nudVHFMin.Name = "nudVHFMin"
         Me.nudVHFMin.Size = New System.Drawing.Size(74, 23)
         Me.nudVHFMin.TabIndex = 24
-        Me.nudVHFMin.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.nudVHFMin.ThousandsSeparator = True
         Me.nudVHFMin.Value = New Decimal(New Integer() {50000, 0, 0, 0})
         '
@@ -431,7 +429,6 @@ Partial Class frmSetUp
         Me.nudHFMax.Name = "nudHFMax"
         Me.nudHFMax.Size = New System.Drawing.Size(74, 23)
         Me.nudHFMax.TabIndex = 22
-        Me.nudHFMax.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.nudHFMax.ThousandsSeparator = True
         Me.nudHFMax.Value = New Decimal(New Integer() {55000, 0, 0, 0})
         '
@@ -453,7 +450,6 @@ Partial Class frmSetUp
         Me.nudHFMin.Name = "nudHFMin"
         Me.nudHFMin.Size = New System.Drawing.Size(74, 23)
         Me.nudHFMin.TabIndex = 20
-        Me.nudHFMin.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.nudHFMin.ThousandsSeparator = True
         Me.nudHFMin.Value = New Decimal(New Integer() {100, 0, 0, 0})
         Me.nudHFMin.Visible = False
@@ -507,7 +503,6 @@ Partial Class frmSetUp
         Me.nudTmrAdj2.Name = "nudTmrAdj2"
         Me.nudTmrAdj2.Size = New System.Drawing.Size(59, 21)
         Me.nudTmrAdj2.TabIndex = 23
-        Me.nudTmrAdj2.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'nudTmrAdj1
         '
@@ -517,7 +512,6 @@ Partial Class frmSetUp
         Me.nudTmrAdj1.Name = "nudTmrAdj1"
         Me.nudTmrAdj1.Size = New System.Drawing.Size(59, 21)
         Me.nudTmrAdj1.TabIndex = 22
-        Me.nudTmrAdj1.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'gbFreqOffsetB
         '
@@ -549,7 +543,6 @@ Partial Class frmSetUp
         Me.nudFreqOffsetB.Name = "nudFreqOffsetB"
         Me.nudFreqOffsetB.Size = New System.Drawing.Size(97, 23)
         Me.nudFreqOffsetB.TabIndex = 8
-        Me.nudFreqOffsetB.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.nudFreqOffsetB.ThousandsSeparator = True
         '
         'Label1
@@ -592,7 +585,6 @@ Partial Class frmSetUp
         Me.nudFreqOffsetA.Name = "nudFreqOffsetA"
         Me.nudFreqOffsetA.Size = New System.Drawing.Size(97, 23)
         Me.nudFreqOffsetA.TabIndex = 18
-        Me.nudFreqOffsetA.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.nudFreqOffsetA.ThousandsSeparator = True
         '
         'Label3
