@@ -12,6 +12,7 @@ Public Class frmSetUp
     Dim openSet As Boolean
     Dim tempView As Integer
     Dim checkedCellText As String
+    Dim endingEditAgain As Boolean
 
     ' Font and Color Dialogs
     Dim fontDlg As New FontDialog
@@ -962,6 +963,23 @@ Public Class frmSetUp
     Private Sub DataGridView1_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellEndEdit
         If checkedCellText IsNot Nothing Then DataGridView1(e.ColumnIndex, e.RowIndex).Value = checkedCellText
         checkedCellText = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' Mono's grid parses the typed text into its cell value's type before CellValidating runs, so
+    ''' text that does not parse ends here: it is put back as CellValidating's rule starts from it
+    ''' and the edit is ended again, once.
+    ''' </summary>
+    Private Sub DataGridView1_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles DataGridView1.DataError
+        If e.Context <> DataGridViewDataErrorContexts.Commit OrElse DataGridView1.EditingControl Is Nothing OrElse endingEditAgain Then Exit Sub
+        Dim cntrl As Control = DataGridView1.EditingControl
+        cntrl.Text = If(IsNumeric(cntrl.Text), CStr(Fix(CDbl(cntrl.Text))), CStr(0))
+        endingEditAgain = True
+        Try
+            DataGridView1.EndEdit()
+        Finally
+            endingEditAgain = False
+        End Try
     End Sub
 
     Private Sub DataGridView1_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles DataGridView1.CellValidating

@@ -30,13 +30,13 @@ Public Class SetUpTests
     End Sub
 
     ''' <summary>
-    ''' Types text into a cell, as a user does, and leaves it.
+    ''' Types text into a cell, as a user does, and ends the edit as Return does.
     ''' </summary>
     Private Shared Function Typed(ByVal grid As DataGridView, ByVal column As Integer, ByVal text As String) As String
         grid.CurrentCell = grid(column, 0)
         grid.BeginEdit(True)
         grid.EditingControl.Text = text
-        grid.CurrentCell = grid(column, 1)
+        grid.EndEdit()
         Return CStr(grid(column, 0).Value)
     End Function
 
@@ -142,7 +142,10 @@ Public Class SetUpTests
                                           Assert.Equal("80", Typed(grid, 2, "95.456"))
                                           Assert.Equal("-12.35", Typed(grid, 2, "-12.345"))
                                           Assert.Equal("0", Typed(grid, 2, "abc"))
+                                          Assert.Equal("123", Typed(grid, 1, "-123.7"))
                                           Assert.Equal("123", Typed(grid, 1, "-123"))
+                                          ClickReadButton(grid, 0)
+                                          Assert.Equal("0", Typed(grid, 1, ""))
                                           grid(1, 0).Value = 100
                                           grid(2, 0).Value = -4.16
                                           s.btnUpdateLCD_2.PerformClick()
