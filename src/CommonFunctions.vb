@@ -9,9 +9,9 @@ Module CommonFunctions
 
     Public Declare Sub Sleep Lib "kernel32" (ByVal dwMiliseconds As Int32)
 
-    Public Declare Function QueryPerformanceCounter Lib "kernel32" (ByRef X As Decimal) As Boolean
+    Public Declare Function QueryPerformanceCounter Lib "kernel32" (ByRef X As Long) As Boolean
 
-    Public Declare Function QueryPerformanceFrequency Lib "kernel32" (ByRef X As Decimal) As Boolean
+    Public Declare Function QueryPerformanceFrequency Lib "kernel32" (ByRef X As Long) As Boolean
 
     'locale setting
     'https://msdn.microsoft.com/en-us/library/office/aa211788(v=office.11).aspx
@@ -173,7 +173,8 @@ Module CommonFunctions
 
         sSepar = New String("a", 10)
         lRetVal = GetLocaleInfo(1024, LOCALE_STHOUSAND, sSepar, 10)
-        ThousandSeparator = Left(sSepar, lRetVal)
+        ' The count includes the terminating null character.
+        ThousandSeparator = Left(sSepar, Math.Max(lRetVal - 1, 0))
     End Function
 
     Function decimalSeparator() As String

@@ -34,6 +34,12 @@ Public Class SerialHID : Inherits SerialBaseClass
     Const MODULE_NAME As String = "SerialHID"
     Dim comBuffer() As Byte = Nothing
     Dim comBufferRx() As Byte = Nothing
+    ''' <summary>
+    ''' The program's forms: the default instances of the UI thread that creates this link. A
+    ''' timer's pool thread would get new default instances of its own.
+    ''' </summary>
+    Dim mainForm As frmMain = frmMain
+    Dim connectForm As frmConnectCounter = frmConnectCounter
     Dim busy As Boolean = False
     Dim bytesNr As Integer
 
@@ -69,6 +75,7 @@ Public Class SerialHID : Inherits SerialBaseClass
     Private Function BufferToMsg(ByVal buffer() As Byte) As String
         Dim i As Short = 1
         Dim buffer2() As Byte = {0}
+        If buffer Is Nothing Then Return ""
         Try
             Do Until buffer(i) = 13             'find CR
                 i = i + 1
@@ -87,6 +94,7 @@ Public Class SerialHID : Inherits SerialBaseClass
         ' last payload byte. Payloads longer than OutputReportByteLength make BlockCopy throw
         ' before the Try.
         Dim buffer(MyHid.Capabilities.OutputReportByteLength) As Byte         'Create a buffer to hold the output report.
+        Dim sendHandle As Microsoft.Win32.SafeHandles.SafeFileHandle = hidHandle
         System.Buffer.BlockCopy(outputReportBuffer, 0, buffer, 1, outputReportBuffer.Count)
         success = False
         outputReportBuffer(0) = 0
@@ -99,7 +107,7 @@ Public Class SerialHID : Inherits SerialBaseClass
                     Else
                         If (fileStreamdevicedata.CanWrite) Then
                             ' If Write blocks for 20 s, OnWriteTimeout runs on a pool thread and
-                            ' closes and reopens the device.
+                            ' closes and reopens the device, and this Write then fails.
                             tmrWriteTimeout.Start()
                             Try
                                 fileStreamdevicedata.Write(buffer, 0, buffer.Length)
@@ -126,10 +134,10 @@ Public Class SerialHID : Inherits SerialBaseClass
             success = False
         End Try
 
-        ' Any failed send closes the stream and handle. Traffic resumes only after comFindTheHid
-        ' opens the device again.
+        ' A failed send closes the stream and handle it was sent on, unless OnWriteTimeout has
+        ' already replaced them. Traffic resumes only after comFindTheHid opens the device again.
         If Not success Then
-            comCloseCommunications()
+            If hidHandle Is sendHandle Then comCloseCommunications()
             Log.logMsg(TraceLevel.Error, "SerialHID.SendOutputReport failed to send command.")
         End If
         SendOutputReports = success
@@ -137,7 +145,7 @@ Public Class SerialHID : Inherits SerialBaseClass
 
     ''' <summary>
     ''' Returns an InputReportByteLength buffer whose byte 0 is the report ID. Returns Nothing if
-    ''' the handle is invalid or the device has no input report.
+    ''' the handle is invalid, the device has no input report or the read failed.
     ''' </summary>
     Private Function ReadInputReports(ByVal async As Boolean) As Array
         Dim buffer() As Byte = Nothing         'Create a buffer to hold the data returned from the device
@@ -175,8 +183,11 @@ Public Class SerialHID : Inherits SerialBaseClass
             RaiseEvent ThreadConnectionLost(Me, "HID: reading device removed")
             success = False
         End Try
-        ' The timer is stopped here again so it is also stopped when the read throws.
+        ' The timer is stopped and the flag cleared here again so that neither stays set when the
+        ' read throws or the stream cannot read.
         tmrReadTimeout.Stop()
+        If Not async Then transferInProgress = False
+        If Not success Then buffer = Nothing
         ReadInputReports = buffer
     End Function
 
@@ -250,7 +261,7 @@ Public Class SerialHID : Inherits SerialBaseClass
     ''' <summary>
     ''' The result has bytesNr + 1 elements. Report bytes 1 to bytesNr fill the first bytesNr, and
     ''' the last element stays 0. For example, bytesNr = 8 returns 9 bytes. bytesNr must not exceed
-    ''' InputReportByteLength - 1.
+    ''' InputReportByteLength - 1. When no report could be read, every element stays 0.
     ''' </summary>
     Public Overrides Function comSendAndReceiveBuffer(ByVal msg As String, ByVal bytesNr As Integer) As Array
         Dim buffer(MyHid.Capabilities.InputReportByteLength - 1) As Byte 'only data (discard first byte)
@@ -259,7 +270,7 @@ Public Class SerialHID : Inherits SerialBaseClass
         SendOutputReports(StrToByteArray(msg))
         System.Threading.Thread.Sleep(MY_DELAY)
         buffer = ReadInputReports(False)
-        Array.Copy(buffer, 1, buffer2, 0, bytesNr)
+        If buffer IsNot Nothing Then Array.Copy(buffer, 1, buffer2, 0, bytesNr)
         Return buffer2
     End Function
 
@@ -289,7 +300,7 @@ Public Class SerialHID : Inherits SerialBaseClass
         Dim buffer2(bytesNr) As Byte        'add second cr
         Log.logMsg(TraceLevel.Info, "CON: ReceiveBuffer.")
         buffer = ReadInputReports(False)
-        Array.Copy(buffer, 1, buffer2, 0, bytesNr)
+        If buffer IsNot Nothing Then Array.Copy(buffer, 1, buffer2, 0, bytesNr)
         Return buffer2
     End Function
 
@@ -377,6 +388,7 @@ Public Class SerialHID : Inherits SerialBaseClass
                                         Log.logMsg(TraceLevel.Always, "HID: FCx interface board detected VID[" & Hex(&H4D8US).PadLeft(4, "0") & "] PID[" & Hex(thisProductId).PadLeft(4, "0") & "][" & Hex(MyHid.DeviceAttributes.VersionNumber).PadLeft(4, "0") & "].")
                                     End If
                                 Next
+                                If Not myDeviceDetected Then hidHandle.Close()
                             Else                                                    'if it is not ours close the handle
                                 myDeviceDetected = False
                                 hidHandle.Close()
@@ -395,15 +407,19 @@ Public Class SerialHID : Inherits SerialBaseClass
                 ' Register to receive notifications if the device is removed or attached.
                 success = MyDeviceManagement.RegisterForDeviceNotifications(
                     myDevicePathName,
-                    frmConnectCounter.Handle,
+                    connectForm.Handle,
                     myGuid,
                     deviceNotificationHandle)
                 ' Get the device's capablities.
 
                 MyHid.Capabilities = MyHid.GetDeviceCapabilities(hidHandle)
-                ' When registration fails, the read/write handle and stream are not opened.
-                ' myDeviceDetected stays True.
-                If (success = False) Then GoTo CloseForm
+                ' When registration fails, the read/write handle and stream are not opened, and the
+                ' board counts as not found.
+                If (success = False) Then
+                    myDeviceDetected = False
+                    hidHandle.Close()
+                    GoTo CloseForm
+                End If
                 hidUsage = MyHid.GetHidUsage(MyHid.Capabilities)
                 GetInputReportBufferSize()
                 ' The query-only handle is replaced here by a read/write handle on the same path.
@@ -448,9 +464,8 @@ CloseForm:
         Try
             Array.Resize(comBuffer, MyHid.Capabilities.InputReportByteLength)
             Try
-                ' transferInProgress is cleared only after a completed synchronous read. While it
-                ' is set, each tick skips the exchange but still checks the count of the last
-                ' buffer.
+                ' transferInProgress is cleared when a synchronous read ends. While it is set, each
+                ' tick skips the exchange but still checks the count of the last buffer.
                 If Not transferInProgress Then           'only one send&receive at a time
                     SendOutputReports(StrToByteArray(":12" & vbCr))
                     ' success is a shared field set by SendOutputReports and ReadInputReports, and
@@ -529,7 +544,7 @@ CloseForm:
     Public Shared Sub Raise(ByVal [event] As [Delegate], ByVal data() As Object)
         If [event] Is Nothing Then Return
         For Each handler As [Delegate] In [event].GetInvocationList()
-            Dim synch As System.ComponentModel.ISynchronizeInvoke = handler.Target
+            Dim synch As System.ComponentModel.ISynchronizeInvoke = TryCast(handler.Target, System.ComponentModel.ISynchronizeInvoke)
             If synch IsNot Nothing AndAlso synch.InvokeRequired Then
                 synch.BeginInvoke(handler, data)
             Else
@@ -559,8 +574,8 @@ CloseForm:
         success = comFindTheHid()
         Log.logMsg(TraceLevel.Error, "SerialHID.OnWriteTimeout FindTheHid [" & success.ToString & "].")
         If success Then
-            frmMain.setOnLineLed(-1)
-            frmConnectCounter.status = onLineStatus.onLine
+            mainForm.BeginInvoke(Sub() mainForm.setOnLineLed(-1))
+            connectForm.status = onLineStatus.onLine
             Log.logMsg(TraceLevel.Error, "SerialHID.OnWriteTimeout set on line")
             SendOutputReports(StrToByteArray(":" & vbCr))
             Log.logMsg(TraceLevel.Error, "SerialHID.OnWriteTimeout CMD_SYNC sent")

@@ -238,7 +238,7 @@ Public Class frmConnectCounter
     Public Shared Sub Raise(ByVal [event] As [Delegate], ByVal data As Object())
         If [event] Is Nothing Then Return
         For Each d As [Delegate] In [event].GetInvocationList
-            Dim s As System.ComponentModel.ISynchronizeInvoke = CType(d.Target, System.ComponentModel.ISynchronizeInvoke)
+            Dim s As System.ComponentModel.ISynchronizeInvoke = TryCast(d.Target, System.ComponentModel.ISynchronizeInvoke)
             If s IsNot Nothing AndAlso s.InvokeRequired Then
                 'Prefer async
                 s.BeginInvoke(d, data)

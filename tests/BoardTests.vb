@@ -53,7 +53,10 @@ Public Class BoardTests
     Public Sub LiveDisplay_ShowsEachReading()
         WithProgram({"HF", "14250000", "-12.37", "900"},
                     Sub(main)
+                        Dim received() As Byte = Nothing
+                        AddHandler Global.FCx.My.Forms.frmConnectCounter.dataFrequency, Sub(sender, bufferRX) received = bufferRX
                         Assert.True(WaitFor(Function() main.lblFrequency.Text = "14,250,000"))
+                        Assert.True(WaitFor(Function() received IsNot Nothing), "a handler that is not a control got no reading")
                         Assert.Equal(" [HF] ", main.gbChannel.Text)
                         Assert.Equal("-12.3", main.lblVin.Text)
                         Assert.Equal("dBm", main.lblVoltMode.Text)
@@ -82,11 +85,33 @@ Public Class BoardTests
                        Dim main As frmMain = StartProgram()
                        Assert.Equal("On Line [2CH]", main.tssOnLine.Text)
                        StopBoard(board)
+                       Assert.Equal("", Global.FCx.My.Forms.frmConnectCounter.sendAndReceive(":99" & vbCr))
                        main.btnPrescaler.PerformClick()
                        Assert.Contains("[0] Connection lost.", Boxes)
                        Assert.Equal("Off Line", main.tssOnLine.Text)
                        Assert.False(main.btnPrescaler.Enabled OrElse main.btnChangeVolt.Enabled)
                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WriteTimeout_ReopensTheBoard_ForTheProgramsOwnForms()
+        WithProgram({"FC4", "14250000"},
+                    Sub(main)
+                        Dim connect As frmConnectCounter = Global.FCx.My.Forms.frmConnectCounter
+                        Assert.True(WaitFor(Function() main.lblFrequency.Text = "14,250,000"))
+                        connect.stopContinuosRxData()
+                        connect.comm.comCloseCommunications()
+                        connect.receive()
+                        connect.status = 0
+                        Dim writeTimeout As Timers.Timer = GetType(SerialHID).GetField("tmrWriteTimeout", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+                        writeTimeout.Interval = 100
+                        writeTimeout.Start()
+                        Assert.True(WaitFor(Function() connect.status = 2), "the status was set on another thread's form")
+                        writeTimeout.Interval = 20000
+                        main.lblFrequency.Text = ""
+                        connect.startContinuosRxData(500)
+                        Assert.True(WaitFor(Function() main.lblFrequency.Text = "14,250,000"), "no reading after a failed read")
+                    End Sub)
     End Sub
 
     <Fact>
