@@ -66,7 +66,7 @@ Module Log
             End Try
         End SyncLock
 
-        RaiseEvent logMsgEvt(title, 0)
+        RaiseEvent logMsgEvt(title, MessageType.Normal)
     End Sub
 
 End Module

@@ -20,7 +20,7 @@ Public Class frmConnectCounter
         ProgressBar1.Visible = False
 
         _usbDriver = "HID"
-        Log.logMsg(0, "CON: loading drive: [" & _usbDriver & "].")
+        Log.logMsg(MessageType.Normal, "CON: loading drive: [" & _usbDriver & "].")
 
         comm = New SerialHID()
         lblDriver.Text = "USB HID"
@@ -29,7 +29,7 @@ Public Class frmConnectCounter
 
         'prelevo i valori dal registro
         myDelay = reg.registryRead("ComPort", "DelayTime", 25)
-        Log.logMsg(0, "CON: waiting time after CMD [" & myDelay.ToString & "]mS.")
+        Log.logMsg(MessageType.Normal, "CON: waiting time after CMD [" & myDelay.ToString & "]mS.")
 
         ' Connecting from a timer lets Load finish and the form appear before the blocking search
         ' starts.
@@ -80,17 +80,17 @@ Public Class frmConnectCounter
         myStatus = 1
         Try
             If comm.comFindTheHid() Then
-                Log.logMsg(0, "CON: read ID msg on port [HID].")
+                Log.logMsg(MessageType.Normal, "CON: read ID msg on port [HID].")
                 Return testFCxID(sendAndReceive(":99" & vbCr))
             Else
-                Log.logMsg(0, "CON: *** NO board FOUND ***.")
+                Log.logMsg(MessageType.Normal, "CON: *** NO board FOUND ***.")
                 descrFW = ""
                 ' Reports status "3" through Raise when no board is found.
                 myThreadConnectionLost(Me, CStr(3))
             End If
         Catch ex As Exception
             myStatus = 0
-            Log.logMsg(0, "CON: testHid exception [" & ex.Message & "].")
+            Log.logMsg(MessageType.Normal, "CON: testHid exception [" & ex.Message & "].")
             descrFW = "(v01.01)"
             myStatus = 0
         End Try
@@ -117,7 +117,7 @@ Public Class frmConnectCounter
                 If comm.comTestPort(portName) Then
                     ' board found on lastPort
                     msg = "Board found on last used port: " & portName & "."
-                    Log.logMsg(0, "CON: " & msg)
+                    Log.logMsg(MessageType.Normal, "CON: " & msg)
                     lblMessage.Text = msg
                     lblMessage.Refresh()
                     Me.Refresh()
@@ -140,7 +140,7 @@ Public Class frmConnectCounter
             Else
                 portName = reg.registryRead("ComPort", "ForcedPort", "COM1")
                 msg = "Forced to search port: " & portName & "."
-                Log.logMsg(0, "CON: " & msg)
+                Log.logMsg(MessageType.Normal, "CON: " & msg)
                 lblMessage.Text = msg
                 lblMessage.Refresh()
 
@@ -152,12 +152,12 @@ Public Class frmConnectCounter
             End If
             ' failed
             myStatus = 0
-            Log.logMsg(3, "CON: *** NO board FOUND ***.")
+            Log.logMsg(MessageType.Warning, "CON: *** NO board FOUND ***.")
             Return False
         Catch ex As Exception
             ' search serial port bug
             myStatus = 0
-            Log.logMsg(0, "CON: testSerial exception [" & ex.Message & "].")
+            Log.logMsg(MessageType.Normal, "CON: testSerial exception [" & ex.Message & "].")
             Return False
         End Try
     End Function
@@ -180,13 +180,13 @@ Public Class frmConnectCounter
                 versionFW = Mid(msg, FC_BufferOffset(kk) + 19, 5) 'converto a 5 digit "01.00"
                 descrFW = FC_Desc(kk) + " (v" + versionFW + ")"
 
-                Log.logMsg(0, "CON: board [" & Mid(msg, 8, 10) & "] [" & versionFW & "] FOUND on port [" & _usbDriver & "].")
+                Log.logMsg(MessageType.Normal, "CON: board [" & Mid(msg, 8, 10) & "] [" & versionFW & "] FOUND on port [" & _usbDriver & "].")
                 myStatus = 2
                 Return True 'found
             End If
         Next
 
-        Log.logMsg(3, "CON: board not recognized, got [" & msg & "].")
+        Log.logMsg(MessageType.Warning, "CON: board not recognized, got [" & msg & "].")
         descrFW = " v01.01"
         myStatus = 0
 
@@ -261,7 +261,7 @@ Public Class frmConnectCounter
         result = comm.comSendCMD(msg)
         If result = False Then
             myStatus = 0
-            Log.logMsg(3, "CON: SendCMD connection LOST[2]")
+            Log.logMsg(MessageType.Warning, "CON: SendCMD connection LOST[2]")
             ' RaiseEvent runs handlers synchronously on the caller's thread, unlike Raise. The
             ' status argument arrives as the text "0".
             RaiseEvent connectionLost(Me, myStatus)
@@ -275,13 +275,13 @@ Public Class frmConnectCounter
         ' Unlike sendCMD, this refuses to send while the status is 0, for example after Continue
         ' was chosen offline.
         If myStatus = 0 Then
-            Log.logMsg(3, "CON: OFF LINE SendCMD failed [" & msg & "].")
+            Log.logMsg(MessageType.Warning, "CON: OFF LINE SendCMD failed [" & msg & "].")
             Return False
         End If
         result = comm.comSendCMD(msg)
         If result = False Then
             myStatus = 0
-            Log.logMsg(3, "CON: SendCMD connection LOST[2]")
+            Log.logMsg(MessageType.Warning, "CON: SendCMD connection LOST[2]")
             RaiseEvent connectionLost(Me, myStatus)
         End If
 
@@ -342,7 +342,7 @@ Public Class frmConnectCounter
 
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
         comm.comCloseCommunications()
-        Log.logMsg(0, "CON: exit")
+        Log.logMsg(MessageType.Normal, "CON: exit")
 
         End
     End Sub
@@ -389,7 +389,7 @@ Public Class frmConnectCounter
         DialogResult = DialogResult.Cancel
         Visible = False
 
-        Log.logMsg(3, "CON: continue OFF LINE")
+        Log.logMsg(MessageType.Warning, "CON: continue OFF LINE")
     End Sub
 
     Private Sub tmrVisible_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrVisible.Tick

@@ -29,7 +29,7 @@ Public Class frmMain
 
         If flagDebug Then
             logTitle("FCx program exit.")
-            logMsg(0, "DELAY 2 sec.")
+            logMsg(MessageType.Normal, "DELAY 2 sec.")
             Thread.Sleep(1000)
             frmLog.Close()
         End If
@@ -80,11 +80,11 @@ Public Class frmMain
             setOnLineLed(2)
             enableButtons(True)
             frmConnectCounter.startContinuosRxData(500)
-            logMsg(0, "FCx: interface [" & frmConnectCounter.boardDesc & "] CONNECTED.")
+            logMsg(MessageType.Normal, "FCx: interface [" & frmConnectCounter.boardDesc & "] CONNECTED.")
         Else
             setOnLineLed(0)
             enableButtons(False)
-            logMsg(3, "FCx: interface NOT CONNECTED.")
+            logMsg(MessageType.Warning, "FCx: interface NOT CONNECTED.")
         End If
 
         ' These handlers are attached whether or not the first connection worked, so a later
@@ -221,7 +221,7 @@ Public Class frmMain
         setOnLineLed(0)
         enableButtons(False)
         MsgBox("[" & status & "] Connection lost.", MsgBoxStyle.Exclamation, "FCx")
-        logMsg(3, "FCx: interface NOT CONNECTED.")
+        logMsg(MessageType.Warning, "FCx: interface NOT CONNECTED.")
 
     End Sub
 
@@ -537,17 +537,17 @@ Public Class frmMain
                             ' Status 2 only gets a liveness test, and any other status is left
                             ' alone.
                             If frmConnectCounter.status = 0 Then
-                                logMsg(0, "MAIN: FCx unit board searching...")
+                                logMsg(MessageType.Normal, "MAIN: FCx unit board searching...")
                                 frmConnectCounter.tryToConnect()
                                 If frmConnectCounter.status = 2 Then
                                     setOnLineLed(2)
                                     enableButtons(True)
                                     frmConnectCounter.startContinuosRxData(500)
-                                    logMsg(0, "MAIN: force to restore view.")
+                                    logMsg(MessageType.Normal, "MAIN: force to restore view.")
                                     logTitle("Restore Connection executed")
                                 Else
                                     setOnLineLed(0)
-                                    logMsg(4, "frmMain.WndProc FCx Connection failed")
+                                    logMsg(MessageType.Error, "frmMain.WndProc FCx Connection failed")
                                 End If
 
                             Else
@@ -563,10 +563,10 @@ Public Class frmMain
                             End If
                             Exit Sub
                         Case Else
-                            logMsg(4, "frmMain.WndProc unmanaged m.WParam: [" & m.WParam.ToInt32().ToString() & "].")
+                            logMsg(MessageType.Error, "frmMain.WndProc unmanaged m.WParam: [" & m.WParam.ToInt32().ToString() & "].")
                     End Select
                 Catch myException As Exception
-                    logMsg(4, "frmMain.WndProc exception: [" & myException.Message & "].")
+                    logMsg(MessageType.Error, "frmMain.WndProc exception: [" & myException.Message & "].")
                     DisplayException(Me.Name, myException)
                     Throw
                 End Try

@@ -236,7 +236,7 @@ Public Class frmSetUp
         nudTmrAdj2.Value = FineAdjust - 50
 
         ' ************************************************************************** Log Message
-        Log.logMsg(0, "FCx: Read GateTimeAdj [" & GateTimeAdjust.ToString & " " & FineAdjust.ToString & "].")
+        Log.logMsg(MessageType.Normal, "FCx: Read GateTimeAdj [" & GateTimeAdjust.ToString & " " & FineAdjust.ToString & "].")
 
         ' read FreqOffset ChHF & ChVHF (Integer in Hz from LCD to GUI)
         buffer = frmConnectCounter.sendAndReceiveBuffer(":32" & vbCr, 11)
@@ -246,19 +246,19 @@ Public Class frmSetUp
 
         Try
             nudFreqOffsetA.Value = freqOffsetA
-            Log.logMsg(0, "FCx: Read FreqOffset ChHF [" & freqOffsetA.ToString & "].")
+            Log.logMsg(MessageType.Normal, "FCx: Read FreqOffset ChHF [" & freqOffsetA.ToString & "].")
         Catch ex As Exception
             nudFreqOffsetA.Value = 0
-            Log.logMsg(3, "FCx: Wrong FreqOffset ChHF [" & freqOffsetA.ToString & "].")
+            Log.logMsg(MessageType.Warning, "FCx: Wrong FreqOffset ChHF [" & freqOffsetA.ToString & "].")
         End Try
 
         freqOffsetB = BitConverter.ToInt32(buffer, boardOffset + 5)
         Try
             nudFreqOffsetB.Value = freqOffsetB
-            Log.logMsg(0, "FCx: Read FreqOffset ChVHF [" & freqOffsetB.ToString & "].")
+            Log.logMsg(MessageType.Normal, "FCx: Read FreqOffset ChVHF [" & freqOffsetB.ToString & "].")
         Catch ex As Exception
             nudFreqOffsetB.Value = 0
-            Log.logMsg(3, "FCx: Wrong FreqOffset ChVHF [" & freqOffsetB.ToString & "].")
+            Log.logMsg(MessageType.Warning, "FCx: Wrong FreqOffset ChVHF [" & freqOffsetB.ToString & "].")
         End Try
 
         ' read FreqAutorange (Integer in Hz from LCD to GUI)
@@ -268,28 +268,28 @@ Public Class frmSetUp
             ' Hz from the device becomes kHz. If the result falls outside the control range, the
             ' fallback equals the value set by btnAutorangeDefault.
             nudHFMin.Value = freqHFmin / 1000
-            Log.logMsg(0, "FCx: Read FreqAutorange HF Min [" & freqHFmin.ToString & "].")
+            Log.logMsg(MessageType.Normal, "FCx: Read FreqAutorange HF Min [" & freqHFmin.ToString & "].")
         Catch ex As Exception
             nudHFMin.Value = 100
-            Log.logMsg(3, "FCx: Wrong FreqAutorange HF Min [" & freqHFmin.ToString & "].")
+            Log.logMsg(MessageType.Warning, "FCx: Wrong FreqAutorange HF Min [" & freqHFmin.ToString & "].")
         End Try
 
         freqHFmax = BitConverter.ToInt32(buffer, boardOffset + 5)
         Try
             nudHFMax.Value = freqHFmax / 1000
-            Log.logMsg(0, "FCx: Read FreqAutorange HF Max [" & freqHFmax.ToString & "].")
+            Log.logMsg(MessageType.Normal, "FCx: Read FreqAutorange HF Max [" & freqHFmax.ToString & "].")
         Catch ex As Exception
             nudHFMax.Value = 55000
-            Log.logMsg(3, "FCx: Wrong FreqAutorange HF Max [" & freqHFmax.ToString & "].")
+            Log.logMsg(MessageType.Warning, "FCx: Wrong FreqAutorange HF Max [" & freqHFmax.ToString & "].")
         End Try
 
         freqVHFmin = BitConverter.ToInt32(buffer, boardOffset + 9)
         Try
             nudVHFMin.Value = freqVHFmin / 1000
-            Log.logMsg(0, "FCx: Read FreqAutorange VHF Min [" & freqVHFmin.ToString & "].")
+            Log.logMsg(MessageType.Normal, "FCx: Read FreqAutorange VHF Min [" & freqVHFmin.ToString & "].")
         Catch ex As Exception
             nudVHFMin.Value = 50000
-            Log.logMsg(3, "FCx: Wrong FreqAutorange VHF Min [" & freqVHFmin.ToString & "].")
+            Log.logMsg(MessageType.Warning, "FCx: Wrong FreqAutorange VHF Min [" & freqVHFmin.ToString & "].")
         End Try
 
         ' read Offset Table
@@ -308,7 +308,7 @@ Public Class frmSetUp
         Dim offset As Single
 
         If frmConnectCounter.status <> 2 Then
-            Log.logMsg(0, "FCx: OFFLINE Failed to updateOffsetTable")
+            Log.logMsg(MessageType.Normal, "FCx: OFFLINE Failed to updateOffsetTable")
             Exit Sub
         End If
 
@@ -348,7 +348,7 @@ Public Class frmSetUp
         ReDim BufferLessSig(3)
 
         If frmConnectCounter.status <> 2 Then
-            Log.logMsg(0, "FCx: OFFLINE Failed to update AdjTime & Offsets")
+            Log.logMsg(MessageType.Normal, "FCx: OFFLINE Failed to update AdjTime & Offsets")
             Exit Sub
         End If
 
@@ -363,15 +363,15 @@ Public Class frmSetUp
 
 
         ' ************************************************************************** Log Message
-        Log.logMsg(0, "FCx: Update GateTimeAdj [" & GateTimeAdjust.ToString & " " & FineAdjust.ToString & "].")
+        Log.logMsg(MessageType.Normal, "FCx: Update GateTimeAdj [" & GateTimeAdjust.ToString & " " & FineAdjust.ToString & "].")
 
         ' update FreqOffset ChHF & ChVHF (Integer in Hz from LCD to GUI)
         freqOffsetA = CInt(nudFreqOffsetA.Value)
         BufferLessSig = BitConverter.GetBytes(freqOffsetA)
-        Log.logMsg(0, "FCx: Update FreqOffsetHF [" & freqOffsetA.ToString & "].")
+        Log.logMsg(MessageType.Normal, "FCx: Update FreqOffsetHF [" & freqOffsetA.ToString & "].")
         freqOffsetB = CInt(nudFreqOffsetB.Value)
         BufferCH2 = BitConverter.GetBytes(freqOffsetB)
-        Log.logMsg(0, "FCx: Update FreqOffsetVHF [" & freqOffsetB.ToString & "].")
+        Log.logMsg(MessageType.Normal, "FCx: Update FreqOffsetVHF [" & freqOffsetB.ToString & "].")
 
         ' The frame is 8 bytes: the HF offset in bytes 0..3 and the VHF offset in bytes 4..7, both
         ' in BitConverter byte order.
@@ -382,16 +382,16 @@ Public Class frmSetUp
         ' update FreqAutorange  (Integer in Hz from LCD to GUI)
         freqHFmin = CInt(nudHFMin.Value * 1000)
         BufferLessSig = BitConverter.GetBytes(freqHFmin)
-        Log.logMsg(0, "FCx: Update FreqAutorange HF Min [" & freqHFmin.ToString & "].")
+        Log.logMsg(MessageType.Normal, "FCx: Update FreqAutorange HF Min [" & freqHFmin.ToString & "].")
         freqHFmax = CInt(nudHFMax.Value * 1000)
         BufferCH2 = BitConverter.GetBytes(freqHFmax)
-        Log.logMsg(0, "FCx: Update FreqAutorange HF Max [" & freqHFmax.ToString & "].")
+        Log.logMsg(MessageType.Normal, "FCx: Update FreqAutorange HF Max [" & freqHFmax.ToString & "].")
         ReDim Preserve BufferLessSig(7) 'qui rileva (8 - 1) per 2 canali 
         Array.ConstrainedCopy(BufferCH2, 0, BufferLessSig, 4, 4)
 
         freqVHFmin = CInt(nudVHFMin.Value * 1000)
         BufferCH2 = BitConverter.GetBytes(freqVHFmin)
-        Log.logMsg(0, "FCx: Update FreqAutorange VHF Min [" & freqVHFmin.ToString & "].")
+        Log.logMsg(MessageType.Normal, "FCx: Update FreqAutorange VHF Min [" & freqVHFmin.ToString & "].")
         ' The frame grows to 12 bytes: HF min, HF max and VHF min at offsets 0, 4 and 8.
         ReDim Preserve BufferLessSig(11)
         Array.ConstrainedCopy(BufferCH2, 0, BufferLessSig, 8, 4)
@@ -415,7 +415,7 @@ Public Class frmSetUp
         Dim VoltOffset As Single
 
         If frmConnectCounter.status <> 2 Then
-            Log.logMsg(0, "FCx: OFFLINE Failed to read OffsetTable")
+            Log.logMsg(MessageType.Normal, "FCx: OFFLINE Failed to read OffsetTable")
             Exit Sub
         End If
 
@@ -468,7 +468,7 @@ Public Class frmSetUp
             End With
 
             ' ************************************************************************** Log Message
-            Log.logMsg(0, "FCx: Read OffsetTable [" & row.ToString & "][" & freqOffset.ToString & _
+            Log.logMsg(MessageType.Normal, "FCx: Read OffsetTable [" & row.ToString & "][" & freqOffset.ToString & _
                        "] dB0[" & offset.ToString & "] slope[" & Format(slope, "#0.000000") & _
                        "] offset[" & Format(VoltOffset, "#0.0000") & "].")
             System.Threading.Thread.Sleep(100)
@@ -489,7 +489,7 @@ Public Class frmSetUp
         Dim ConvBuf(4) As Byte
 
         If frmConnectCounter.status <> 2 Then
-            Log.logMsg(0, "FCx: OFFLINE Failed to write OffsetTable")
+            Log.logMsg(MessageType.Normal, "FCx: OFFLINE Failed to write OffsetTable")
             Exit Sub
         End If
 
@@ -516,11 +516,11 @@ Public Class frmSetUp
 
             frmConnectCounter.sendBuffer(":37", Buffer)
 
-            Log.logMsg(0, "FCx: Write OffsetTable [" & memNumber.ToString & "][" & freqOffset.ToString & _
+            Log.logMsg(MessageType.Normal, "FCx: Write OffsetTable [" & memNumber.ToString & "][" & freqOffset.ToString & _
                        "] dB0[" & VoltOffset.ToString & "] slope[" & Format(slopeDb, "#0.000000") & _
                        "] offset[" & Format(offsetDb, "#0.0000") & "].")
         Catch ex As Exception
-            Log.logMsg(4, "FCx: ERROR Write OffsetTable [" & memNumber.ToString & "][" & freqOffset.ToString & _
+            Log.logMsg(MessageType.Error, "FCx: ERROR Write OffsetTable [" & memNumber.ToString & "][" & freqOffset.ToString & _
                        "] dB0[" & VoltOffset.ToString & "] slope[" & Format(slopeDb, "#0.000000") & _
                        "] offset[" & Format(offsetDb, "#0.0000") & "].")
         End Try
@@ -539,7 +539,7 @@ Public Class frmSetUp
         Dim offset As Single
 
         If frmConnectCounter.status <> 2 Then
-            Log.logMsg(0, "FCx: OFFLINE Failed to updateSlopeOffset")
+            Log.logMsg(MessageType.Normal, "FCx: OFFLINE Failed to updateSlopeOffset")
             Exit Sub
         End If
 
@@ -654,7 +654,7 @@ Public Class frmSetUp
                   "Please confirm.", MsgBoxStyle.Critical Or MsgBoxStyle.OkCancel, "FCx - SetUp") = MsgBoxResult.Cancel Then Exit Sub
 
         ' ************************************************************************** Log Message
-        Log.logMsg(0, "SETUP delete ")
+        Log.logMsg(MessageType.Normal, "SETUP delete ")
 
         registryDelete(Nothing, Nothing)
 
@@ -807,14 +807,14 @@ Public Class frmSetUp
         End If
 
         ' ************************************************************************** Log Message
-        Log.logMsg(0, "FCx: set default GateTimeAdj [" & nudTmrAdj1.Value.ToString & " " & nudTmrAdj2.Value.ToString & "].")
+        Log.logMsg(MessageType.Normal, "FCx: set default GateTimeAdj [" & nudTmrAdj1.Value.ToString & " " & nudTmrAdj2.Value.ToString & "].")
 
     End Sub
 
     Private Sub btnUpdateLCD_1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdateLCD_1.Click
         ' ************************************************************************** update offset 
         If frmConnectCounter.status <> 2 Then
-            Log.logMsg(0, "FCx: OFFLINE btnUpdateLCD_1 failed.")
+            Log.logMsg(MessageType.Normal, "FCx: OFFLINE btnUpdateLCD_1 failed.")
             Exit Sub
         End If
 
@@ -824,7 +824,7 @@ Public Class frmSetUp
     Private Sub btnUpdateLCD_2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdateLCD_2.Click
         ' ************************************************************************** update offset table 
         If frmConnectCounter.status <> 2 Then
-            Log.logMsg(0, "FCx: OFFLINE btnUpdateLCD_2 failed.")
+            Log.logMsg(MessageType.Normal, "FCx: OFFLINE btnUpdateLCD_2 failed.")
             Exit Sub
         End If
 
@@ -839,7 +839,7 @@ Public Class frmSetUp
     Private Sub btnUpdateLCD_3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdateLCD_3.Click
         ' ************************************************************************** update Autorange 
         If frmConnectCounter.status <> 2 Then
-            Log.logMsg(0, "FCx: OFFLINE btnUpdateLCD_3 failed.")
+            Log.logMsg(MessageType.Normal, "FCx: OFFLINE btnUpdateLCD_3 failed.")
             Exit Sub
         End If
 
@@ -873,7 +873,7 @@ Public Class frmSetUp
             End With
         Next
 
-        Log.logMsg(0, "FCx: cleared OffsetTable to default value.")
+        Log.logMsg(MessageType.Normal, "FCx: cleared OffsetTable to default value.")
         Me.Refresh()
 
     End Sub
@@ -898,7 +898,7 @@ Public Class frmSetUp
 
     Private Sub btnLcdDebug_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If frmConnectCounter.status <> 2 Then
-            Log.logMsg(0, "FCx: OFFLINE Failed to update LCD Debug Mode")
+            Log.logMsg(MessageType.Normal, "FCx: OFFLINE Failed to update LCD Debug Mode")
             Exit Sub
         End If
 
@@ -927,7 +927,7 @@ Public Class frmSetUp
             level0 = CSng(Math.Round((sample * 2.44379 / 25) - 80, 2))
 
             ' ************************************************************************** Log Message
-            Log.logMsg(0, "FCx: Read 0dBOffset [" & memNumber.ToString & "] " & "sample[" _
+            Log.logMsg(MessageType.Normal, "FCx: Read 0dBOffset [" & memNumber.ToString & "] " & "sample[" _
                        & sample.ToString & "] dB0[" & level0.ToString & "].")
 
             ' A reading is clamped to ±10 and stored negated, so a measured 7.98 becomes a 0dB
@@ -936,7 +936,7 @@ Public Class frmSetUp
             If level0 < -10 Then level0 = -10
 
             ' ************************************************************************** Log Message
-            Log.logMsg(0, "FCx: Read 0dBOffset [" & memNumber.ToString & "][" & freqOffset.ToString _
+            Log.logMsg(MessageType.Normal, "FCx: Read 0dBOffset [" & memNumber.ToString & "][" & freqOffset.ToString _
                        & "] [" & level0.ToString & "].")
 
             ' ************************************************************************** Datagrid
