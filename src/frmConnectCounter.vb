@@ -43,7 +43,7 @@ Public Class frmConnectCounter
             btnRetry.Visible = True
             btnContinue.Visible = True
             btnExit.Visible = True
-            myStatus = 0
+            myStatus = onLineStatus.offLine
         Else
             'si è connesso
             If testFwVersion() Then
@@ -54,7 +54,7 @@ Public Class frmConnectCounter
                 tmrVisible.Enabled = True
             End If
             ' Set for both firmware outcomes, so the form hides itself after tmrVisible fires.
-            myStatus = 2
+            myStatus = onLineStatus.onLine
         End If
         Me.Cursor = Cursors.Default
     End Sub
@@ -77,7 +77,7 @@ Public Class frmConnectCounter
     End Function
 
     Public Function testHid() As Boolean
-        myStatus = 1
+        myStatus = onLineStatus.inProgress
         Try
             If comm.comFindTheHid() Then
                 Log.logMsg(MessageType.Normal, "CON: read ID msg on port [HID].")
@@ -89,10 +89,10 @@ Public Class frmConnectCounter
                 myThreadConnectionLost(Me, CStr(3))
             End If
         Catch ex As Exception
-            myStatus = 0
+            myStatus = onLineStatus.offLine
             Log.logMsg(MessageType.Normal, "CON: testHid exception [" & ex.Message & "].")
             descrFW = "(v01.01)"
-            myStatus = 0
+            myStatus = onLineStatus.offLine
         End Try
         Return False
     End Function
@@ -100,7 +100,7 @@ Public Class frmConnectCounter
     Private Function testSerial() As Boolean
         Dim msg As String
 
-        myStatus = 1
+        myStatus = onLineStatus.inProgress
         'If retrieve connection values from registry
         Dim frcSelectPort As Boolean = reg.registryRead("ComPort", "ForceSelection", False)
 
@@ -121,7 +121,7 @@ Public Class frmConnectCounter
                     lblMessage.Text = msg
                     lblMessage.Refresh()
                     Me.Refresh()
-                    myStatus = 2
+                    myStatus = onLineStatus.onLine
                     Return True
                 Else
                     ' search the port witin the list
@@ -132,7 +132,7 @@ Public Class frmConnectCounter
                         If comm.comTestPort(portName) Then
                             ' board found
                             reg.registryWrite("ComPort", "LastPort", portName)
-                            myStatus = 2
+                            myStatus = onLineStatus.onLine
                             Return True
                         End If
                     Next
@@ -146,17 +146,17 @@ Public Class frmConnectCounter
 
                 If comm.comTestPort(portName) Then
                     ' board found on preselectedPort
-                    myStatus = 2
+                    myStatus = onLineStatus.onLine
                     Return True
                 End If
             End If
             ' failed
-            myStatus = 0
+            myStatus = onLineStatus.offLine
             Log.logMsg(MessageType.Warning, "CON: *** NO board FOUND ***.")
             Return False
         Catch ex As Exception
             ' search serial port bug
-            myStatus = 0
+            myStatus = onLineStatus.offLine
             Log.logMsg(MessageType.Normal, "CON: testSerial exception [" & ex.Message & "].")
             Return False
         End Try
@@ -181,14 +181,14 @@ Public Class frmConnectCounter
                 descrFW = FC_Desc(kk) + " (v" + versionFW + ")"
 
                 Log.logMsg(MessageType.Normal, "CON: board [" & Mid(msg, 8, 10) & "] [" & versionFW & "] FOUND on port [" & _usbDriver & "].")
-                myStatus = 2
+                myStatus = onLineStatus.onLine
                 Return True 'found
             End If
         Next
 
         Log.logMsg(MessageType.Warning, "CON: board not recognized, got [" & msg & "].")
         descrFW = " v01.01"
-        myStatus = 0
+        myStatus = onLineStatus.offLine
 
         frmMain.Text = "teltatix FCx " & descrFW
 
@@ -220,7 +220,7 @@ Public Class frmConnectCounter
     End Function
 
     Private Sub myThreadConnectionLost(ByVal sender As Object, ByVal status As String)
-        myStatus = 0
+        myStatus = onLineStatus.offLine
         ' connectionLostEvent is the delegate behind the connectionLost event. Passing it to Raise
         ' lets UI handlers be called safely from the communication thread.
         Raise(connectionLostEvent, New Object() {sender, status})
@@ -260,7 +260,7 @@ Public Class frmConnectCounter
         Dim result As Boolean
         result = comm.comSendCMD(msg)
         If result = False Then
-            myStatus = 0
+            myStatus = onLineStatus.offLine
             Log.logMsg(MessageType.Warning, "CON: SendCMD connection LOST[2]")
             ' RaiseEvent runs handlers synchronously on the caller's thread, unlike Raise. The
             ' status argument arrives as the text "0".
@@ -274,13 +274,13 @@ Public Class frmConnectCounter
         Dim result As Boolean
         ' Unlike sendCMD, this refuses to send while the status is 0, for example after Continue
         ' was chosen offline.
-        If myStatus = 0 Then
+        If myStatus = onLineStatus.offLine Then
             Log.logMsg(MessageType.Warning, "CON: OFF LINE SendCMD failed [" & msg & "].")
             Return False
         End If
         result = comm.comSendCMD(msg)
         If result = False Then
-            myStatus = 0
+            myStatus = onLineStatus.offLine
             Log.logMsg(MessageType.Warning, "CON: SendCMD connection LOST[2]")
             RaiseEvent connectionLost(Me, myStatus)
         End If
@@ -368,7 +368,7 @@ Public Class frmConnectCounter
             tryToConnect()
             ' A status of 2 means a board answered, even if its firmware was judged incompatible,
             ' so the retries stop.
-            If (myStatus = 2) Then
+            If (myStatus = onLineStatus.onLine) Then
                 Exit For
             Else
                 btnExit.Enabled = True

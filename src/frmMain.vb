@@ -76,13 +76,13 @@ Public Class frmMain
         logTitle("Connect USB")
         ' ShowDialog blocks until the connect form closes. Status 2 means the unit is online.
         frmConnectCounter.ShowDialog()
-        If frmConnectCounter.status = 2 Then
-            setOnLineLed(2)
+        If frmConnectCounter.status = onLineStatus.onLine Then
+            setOnLineLed(onLineStatus.onLine)
             enableButtons(True)
             frmConnectCounter.startContinuosRxData(500)
             logMsg(MessageType.Normal, "FCx: interface [" & frmConnectCounter.boardDesc & "] CONNECTED.")
         Else
-            setOnLineLed(0)
+            setOnLineLed(onLineStatus.offLine)
             enableButtons(False)
             logMsg(MessageType.Warning, "FCx: interface NOT CONNECTED.")
         End If
@@ -170,7 +170,7 @@ Public Class frmMain
 
         ' With no unit connected, both offsets stay 0, so no offset text is ever added to the
         ' channel caption.
-        If frmConnectCounter.status = 0 Then Return
+        If frmConnectCounter.status = onLineStatus.offLine Then Return
         bufferRX = frmConnectCounter.sendAndReceiveBuffer(":32" & vbCr, 11)
         ' The reply carries the two channel offsets as little-endian Int32s after the board's lead
         ' bytes, at FC_BufferOffset + 1 and + 5, as frmSetUp.getAdjData reads them.
@@ -218,7 +218,7 @@ Public Class frmMain
 
         versionFW = "--.--"
         descrFW = ""
-        setOnLineLed(0)
+        setOnLineLed(onLineStatus.offLine)
         enableButtons(False)
         MsgBox("[" & status & "] Connection lost.", MsgBoxStyle.Exclamation, "FCx")
         logMsg(MessageType.Warning, "FCx: interface NOT CONNECTED.")
@@ -390,22 +390,22 @@ Public Class frmMain
         Dim onLineImage As Bitmap = Nothing
 
         Select Case status
-            Case 0
+            Case onLineStatus.offLine
                 tssOnLine.Text = ("Off Line")
                 onLineImage = My.Resources.red_off
-            Case 1
+            Case onLineStatus.inProgress
                 tssOnLine.Text = ("Connecting")
                 onLineImage = My.Resources.red_on
-            Case 2
+            Case onLineStatus.onLine
                 tssOnLine.Text = ("On Line [" & frmConnectCounter.boardDesc & "]")
                 onLineImage = My.Resources.green_blink
-            Case 3
+            Case onLineStatus.onLineLogging
                 tssOnLine.Text = ("Collecting Data [" & frmConnectCounter.boardDesc & "]")
                 onLineImage = My.Resources.yellow_blink
-            Case 4
+            Case onLineStatus.onHold
                 tssOnLine.Text = ("On Hold [" & frmConnectCounter.boardDesc & "]")
                 onLineImage = My.Resources.red_on
-            Case 5
+            Case onLineStatus.wait
                 tssOnLine.Text = ("WAIT...")
                 onLineImage = My.Resources.red_on
         End Select
@@ -536,26 +536,26 @@ Public Class frmMain
                             ' Status 0 means nothing is connected, so a new connection is tried.
                             ' Status 2 only gets a liveness test, and any other status is left
                             ' alone.
-                            If frmConnectCounter.status = 0 Then
+                            If frmConnectCounter.status = onLineStatus.offLine Then
                                 logMsg(MessageType.Normal, "MAIN: FCx unit board searching...")
                                 frmConnectCounter.tryToConnect()
-                                If frmConnectCounter.status = 2 Then
-                                    setOnLineLed(2)
+                                If frmConnectCounter.status = onLineStatus.onLine Then
+                                    setOnLineLed(onLineStatus.onLine)
                                     enableButtons(True)
                                     frmConnectCounter.startContinuosRxData(500)
                                     logMsg(MessageType.Normal, "MAIN: force to restore view.")
                                     logTitle("Restore Connection executed")
                                 Else
-                                    setOnLineLed(0)
+                                    setOnLineLed(onLineStatus.offLine)
                                     logMsg(MessageType.Error, "frmMain.WndProc FCx Connection failed")
                                 End If
 
                             Else
                                 ' test for alive connection
-                                If frmConnectCounter.status = 2 Then
+                                If frmConnectCounter.status = onLineStatus.onLine Then
                                     flagStatus = frmConnectCounter.testHid()
                                     If Not flagStatus Then
-                                        setOnLineLed(0)
+                                        setOnLineLed(onLineStatus.offLine)
                                         logTitle("Unit removed")
                                     End If
 

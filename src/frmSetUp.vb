@@ -143,7 +143,7 @@ Public Class frmSetUp
         status = frmConnectCounter.status
         ' Device controls are enabled, and values read, only when status is 2. Otherwise the tabs
         ' keep their designer defaults.
-        If status <> 2 Then
+        If status <> onLineStatus.onLine Then
             tbFreqAdjust.Enabled = False
             tbFreqOffset.Enabled = False
 
@@ -213,7 +213,7 @@ Public Class frmSetUp
         Dim GateTimeAdjust As Integer
         Dim FineAdjust As Integer
 
-        If frmConnectCounter.status <> 2 Then
+        If frmConnectCounter.status <> onLineStatus.onLine Then
             Exit Sub
         End If
 
@@ -307,7 +307,7 @@ Public Class frmSetUp
         Dim slope As Single
         Dim offset As Single
 
-        If frmConnectCounter.status <> 2 Then
+        If frmConnectCounter.status <> onLineStatus.onLine Then
             Log.logMsg(MessageType.Normal, "FCx: OFFLINE Failed to updateOffsetTable")
             Exit Sub
         End If
@@ -347,7 +347,7 @@ Public Class frmSetUp
         FineAdjust = CInt(nudTmrAdj2.Value + 50)
         ReDim BufferLessSig(3)
 
-        If frmConnectCounter.status <> 2 Then
+        If frmConnectCounter.status <> onLineStatus.onLine Then
             Log.logMsg(MessageType.Normal, "FCx: OFFLINE Failed to update AdjTime & Offsets")
             Exit Sub
         End If
@@ -414,7 +414,7 @@ Public Class frmSetUp
         Dim offset As Single
         Dim VoltOffset As Single
 
-        If frmConnectCounter.status <> 2 Then
+        If frmConnectCounter.status <> onLineStatus.onLine Then
             Log.logMsg(MessageType.Normal, "FCx: OFFLINE Failed to read OffsetTable")
             Exit Sub
         End If
@@ -488,7 +488,7 @@ Public Class frmSetUp
         Dim Buffer(17) As Byte
         Dim ConvBuf(4) As Byte
 
-        If frmConnectCounter.status <> 2 Then
+        If frmConnectCounter.status <> onLineStatus.onLine Then
             Log.logMsg(MessageType.Normal, "FCx: OFFLINE Failed to write OffsetTable")
             Exit Sub
         End If
@@ -538,7 +538,7 @@ Public Class frmSetUp
         Dim slope As Single
         Dim offset As Single
 
-        If frmConnectCounter.status <> 2 Then
+        If frmConnectCounter.status <> onLineStatus.onLine Then
             Log.logMsg(MessageType.Normal, "FCx: OFFLINE Failed to updateSlopeOffset")
             Exit Sub
         End If
@@ -797,7 +797,7 @@ Public Class frmSetUp
         nudTmrAdj1.Value = 0
         nudTmrAdj2.Value = 0
 
-        If frmConnectCounter.status <> 2 Then
+        If frmConnectCounter.status <> onLineStatus.onLine Then
             Exit Sub
         End If
 
@@ -813,7 +813,7 @@ Public Class frmSetUp
 
     Private Sub btnUpdateLCD_1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdateLCD_1.Click
         ' ************************************************************************** update offset 
-        If frmConnectCounter.status <> 2 Then
+        If frmConnectCounter.status <> onLineStatus.onLine Then
             Log.logMsg(MessageType.Normal, "FCx: OFFLINE btnUpdateLCD_1 failed.")
             Exit Sub
         End If
@@ -823,7 +823,7 @@ Public Class frmSetUp
 
     Private Sub btnUpdateLCD_2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdateLCD_2.Click
         ' ************************************************************************** update offset table 
-        If frmConnectCounter.status <> 2 Then
+        If frmConnectCounter.status <> onLineStatus.onLine Then
             Log.logMsg(MessageType.Normal, "FCx: OFFLINE btnUpdateLCD_2 failed.")
             Exit Sub
         End If
@@ -838,7 +838,7 @@ Public Class frmSetUp
 
     Private Sub btnUpdateLCD_3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUpdateLCD_3.Click
         ' ************************************************************************** update Autorange 
-        If frmConnectCounter.status <> 2 Then
+        If frmConnectCounter.status <> onLineStatus.onLine Then
             Log.logMsg(MessageType.Normal, "FCx: OFFLINE btnUpdateLCD_3 failed.")
             Exit Sub
         End If
@@ -897,7 +897,7 @@ Public Class frmSetUp
     End Sub
 
     Private Sub btnLcdDebug_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        If frmConnectCounter.status <> 2 Then
+        If frmConnectCounter.status <> onLineStatus.onLine Then
             Log.logMsg(MessageType.Normal, "FCx: OFFLINE Failed to update LCD Debug Mode")
             Exit Sub
         End If
