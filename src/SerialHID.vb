@@ -245,7 +245,7 @@ Public Class SerialHID : Inherits SerialBaseClass
         Dim myMsg As String = ""
         Dim [try] As Integer
         ' The sync command ':' + CR is not logged.
-        If msg <> ":" & vbCr Then
+        If msg <> CMD_SYNC Then
             Log.logMsg(TraceLevel.Info, "HID: SendCMD [" & msg & "].")
         End If
         For [try] = 1 To 3                                        'try 3 times
@@ -467,7 +467,7 @@ CloseForm:
                 ' transferInProgress is cleared when a synchronous read ends. While it is set, each
                 ' tick skips the exchange but still checks the count of the last buffer.
                 If Not transferInProgress Then           'only one send&receive at a time
-                    SendOutputReports(StrToByteArray(":12" & vbCr))
+                    SendOutputReports(StrToByteArray(CMD_ReadData))
                     ' success is a shared field set by SendOutputReports and ReadInputReports, and
                     ' also by the timeout handlers on other threads. It must be read right after
                     ' the call it refers to.
@@ -559,7 +559,7 @@ CloseForm:
     ''' </summary>
     Private Sub OnReadTimeout(ByVal source As Object, ByVal e As Timers.ElapsedEventArgs)
         tmrReadTimeout.Stop()
-        success = SendOutputReports(StrToByteArray(":" & vbCr))
+        success = SendOutputReports(StrToByteArray(CMD_SYNC))
         Log.logMsg(TraceLevel.Error, "SerialHID.OnReadTimeout CMD_SYNC sent")
     End Sub
 
@@ -577,7 +577,7 @@ CloseForm:
             mainForm.BeginInvoke(Sub() mainForm.setOnLineLed(-1))
             connectForm.status = onLineStatus.onLine
             Log.logMsg(TraceLevel.Error, "SerialHID.OnWriteTimeout set on line")
-            SendOutputReports(StrToByteArray(":" & vbCr))
+            SendOutputReports(StrToByteArray(CMD_SYNC))
             Log.logMsg(TraceLevel.Error, "SerialHID.OnWriteTimeout CMD_SYNC sent")
         Else
             OnProcessingConnectionLost(Me, "HID OnWriteTimeout")

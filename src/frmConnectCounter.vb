@@ -81,7 +81,7 @@ Public Class frmConnectCounter
         Try
             If comm.comFindTheHid() Then
                 Log.logMsg(MessageType.Normal, "CON: read ID msg on port [HID].")
-                Return testFCxID(sendAndReceive(":99" & vbCr))
+                Return testFCxID(sendAndReceive(CMD_ID))
             Else
                 Log.logMsg(MessageType.Normal, "CON: *** NO board FOUND ***.")
                 descrFW = ""

@@ -171,7 +171,7 @@ Public Class frmMain
         ' With no unit connected, both offsets stay 0, so no offset text is ever added to the
         ' channel caption.
         If frmConnectCounter.status = onLineStatus.offLine Then Return
-        bufferRX = frmConnectCounter.sendAndReceiveBuffer(":32" & vbCr, 11)
+        bufferRX = frmConnectCounter.sendAndReceiveBuffer(CMD_ReadFreqOffset, 11)
         ' The reply carries the two channel offsets as little-endian Int32s after the board's lead
         ' bytes, at FC_BufferOffset + 1 and + 5, as frmSetUp.getAdjData reads them.
         freqOffset(0) = System.BitConverter.ToInt32(bufferRX, FC_BufferOffset(frmConnectCounter.boardType) + 1)
@@ -372,14 +372,14 @@ Public Class frmMain
     Private Sub btnChangeVolt_Click(ByVal sender As System.Object, _
         ByVal e As System.EventArgs) Handles btnChangeVolt.Click
 
-        Call frmConnectCounter.sendCMD(":23" & vbCr)
+        Call frmConnectCounter.sendCMD(CMD_ChangeVolt)
 
     End Sub
 
     Public Sub btnPrescaler_Click(ByVal sender As System.Object, _
         ByVal e As System.EventArgs) Handles btnPrescaler.Click
 
-        Call frmConnectCounter.sendCMD(":22" & vbCr)
+        Call frmConnectCounter.sendCMD(CMD_ChangeChannel)
 
     End Sub
 #End Region

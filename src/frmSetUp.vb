@@ -225,7 +225,7 @@ Public Class frmSetUp
 
 
         ' read GateTimeAdjust and FineAdjust (0-255) value
-        buffer = frmConnectCounter.sendAndReceiveBuffer(":30" & vbCr, 7)
+        buffer = frmConnectCounter.sendAndReceiveBuffer(CMD_ReadGateTimeAdj, 7)
         ' boardOffset skips the board-specific lead bytes. The two values follow it.
         GateTimeAdjust = CInt(buffer(boardOffset + 1))
         FineAdjust = CInt(buffer(boardOffset + 2))
@@ -239,7 +239,7 @@ Public Class frmSetUp
         Log.logMsg(MessageType.Normal, "FCx: Read GateTimeAdj [" & GateTimeAdjust.ToString & " " & FineAdjust.ToString & "].")
 
         ' read FreqOffset ChHF & ChVHF (Integer in Hz from LCD to GUI)
-        buffer = frmConnectCounter.sendAndReceiveBuffer(":32" & vbCr, 11)
+        buffer = frmConnectCounter.sendAndReceiveBuffer(CMD_ReadFreqOffset, 11)
         ' HF and VHF offsets are two Int32 values at boardOffset + 1 and + 5. A value outside the
         ' ±500,000,000 range of the control throws and is shown as 0.
         freqOffsetA = BitConverter.ToInt32(buffer, boardOffset + 1)
@@ -262,7 +262,7 @@ Public Class frmSetUp
         End Try
 
         ' read FreqAutorange (Integer in Hz from LCD to GUI)
-        buffer = frmConnectCounter.sendAndReceiveBuffer(":34" & vbCr, boardOffset + 15)
+        buffer = frmConnectCounter.sendAndReceiveBuffer(CMD_ReadFreqAutorange, boardOffset + 15)
         freqHFmin = BitConverter.ToInt32(buffer, boardOffset + 1)
         Try
             ' Hz from the device becomes kHz. If the result falls outside the control range, the
@@ -359,7 +359,7 @@ Public Class frmSetUp
         BufferLessSig(1) = CByte(FineAdjust)
         BufferLessSig(2) = CByte(BufferLessSig(2) = 0)
 
-        frmConnectCounter.sendBuffer(":31", BufferLessSig)
+        frmConnectCounter.sendBuffer(CMD_SendGateTimeAdj, BufferLessSig)
 
 
         ' ************************************************************************** Log Message
@@ -377,7 +377,7 @@ Public Class frmSetUp
         ' in BitConverter byte order.
         ReDim Preserve BufferLessSig(7) 'qui rileva (8 - 1) per 2 canali 
         Array.ConstrainedCopy(BufferCH2, 0, BufferLessSig, 4, 4)
-        frmConnectCounter.sendBuffer(":33", BufferLessSig)
+        frmConnectCounter.sendBuffer(CMD_SendFreqOffset, BufferLessSig)
 
         ' update FreqAutorange  (Integer in Hz from LCD to GUI)
         freqHFmin = CInt(nudHFMin.Value * 1000)
@@ -395,7 +395,7 @@ Public Class frmSetUp
         ' The frame grows to 12 bytes: HF min, HF max and VHF min at offsets 0, 4 and 8.
         ReDim Preserve BufferLessSig(11)
         Array.ConstrainedCopy(BufferCH2, 0, BufferLessSig, 8, 4)
-        frmConnectCounter.sendBuffer(":35", BufferLessSig)
+        frmConnectCounter.sendBuffer(CMD_SendFreqAutorange, BufferLessSig)
 
         ' restart CONTinuos READING mode 
         frmConnectCounter.startContinuosRxData(500)
@@ -433,7 +433,7 @@ Public Class frmSetUp
         ' makes a full read take at least 1.6 s.
         For row = offsetTableStart To CShort(offsetTableRow)
             req(0) = CByte(row)
-            frmConnectCounter.sendBuffer(":36", req)
+            frmConnectCounter.sendBuffer(CMD_ReadOffsetTable, req)
             buffer = frmConnectCounter.receiveBuffer(22)
 
             Try
@@ -514,7 +514,7 @@ Public Class frmSetUp
             ConvBuf = BitConverter.GetBytes(CInt(offsetDb * 10000))
             Array.ConstrainedCopy(ConvBuf, 0, Buffer, 13, 4)
 
-            frmConnectCounter.sendBuffer(":37", Buffer)
+            frmConnectCounter.sendBuffer(CMD_SendOffsetTable, Buffer)
 
             Log.logMsg(MessageType.Normal, "FCx: Write OffsetTable [" & memNumber.ToString & "][" & freqOffset.ToString & _
                        "] dB0[" & VoltOffset.ToString & "] slope[" & Format(slopeDb, "#0.000000") & _
@@ -916,7 +916,7 @@ Public Class frmSetUp
             Dim memNumber As Short = CShort(e.RowIndex)
 
             ' read measured signal
-            buffer = frmConnectCounter.sendAndReceiveBuffer(":12" & vbCr, 19)
+            buffer = frmConnectCounter.sendAndReceiveBuffer(CMD_ReadData, 19)
             ' This reply is read at fixed index 4, not at boardOffset. The Hz value is divided to
             ' kHz and CInt rounds it to a whole number.
             freqOffset = CInt(BitConverter.ToInt32(buffer, 4) / 1000)
