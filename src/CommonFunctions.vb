@@ -172,7 +172,7 @@ Module CommonFunctions
         Dim sSepar As String
 
         sSepar = New String("a", 10)
-        lRetVal = GetLocaleInfo(1024, LOCALE_STHOUSAND, sSepar, 10)
+        lRetVal = GetLocaleInfo(LOCALE_USER_DEFAULT, LOCALE_STHOUSAND, sSepar, 10)
         ' The count includes the terminating null character.
         ThousandSeparator = Left(sSepar, Math.Max(lRetVal - 1, 0))
     End Function

@@ -203,7 +203,7 @@ Public Class SerialHID : Inherits SerialBaseClass
         Dim myMsg As String = ""
         Dim [try] As Integer
         Log.logMsg(TraceLevel.Info, "HID: SendACK [" & msg & "].")
-        For [try] = 1 To 3
+        For [try] = 1 To RETRY_MAX
             If Not SendOutputReports(StrToByteArray(msg)) Then
             Else
                 System.Threading.Thread.Sleep(MY_DELAY)
@@ -223,7 +223,7 @@ Public Class SerialHID : Inherits SerialBaseClass
         Dim myMsg As String = ""
         Dim [try] As Integer
         Log.logMsg(TraceLevel.Info, "HID: Send&Receive [" & msg & "].")
-        For [try] = 1 To 3                                        'try 3 times
+        For [try] = 1 To RETRY_MAX                                        'try 3 times
             ' The read is attempted even after a failed send. The first non-empty reply is
             ' returned, and "" is returned after 3 attempts.
             If Not SendOutputReports(StrToByteArray(msg)) Then
@@ -248,7 +248,7 @@ Public Class SerialHID : Inherits SerialBaseClass
         If msg <> CMD_SYNC Then
             Log.logMsg(TraceLevel.Info, "HID: SendCMD [" & msg & "].")
         End If
-        For [try] = 1 To 3                                        'try 3 times
+        For [try] = 1 To RETRY_MAX                                        'try 3 times
             If SendOutputReports(StrToByteArray(msg)) Then
                 System.Threading.Thread.Sleep(MY_DELAY)
                 Return True
@@ -377,7 +377,7 @@ Public Class SerialHID : Inherits SerialBaseClass
 
                         If success = True Then      'The attributes structure is valid.
                             ' Find out if the device matches the one we're looking for.
-                            If MyHid.DeviceAttributes.VendorID = &H4D8 Then
+                            If MyHid.DeviceAttributes.VendorID = VENDOR_ID Then
                                 ' A match needs the vendor ID plus any entry of ProductID. The
                                 ' loop stops at the first match or after all 256 path slots.
                                 For Each thisProductId In ProductID
@@ -385,7 +385,7 @@ Public Class SerialHID : Inherits SerialBaseClass
                                         myDeviceDetected = True
                                         myDevicePathName = devicePathName(i)        'save the DevicePathName for future use
                                         ' The device has been detected.
-                                        Log.logMsg(TraceLevel.Always, "HID: FCx interface board detected VID[" & Hex(&H4D8US).PadLeft(4, "0") & "] PID[" & Hex(thisProductId).PadLeft(4, "0") & "][" & Hex(MyHid.DeviceAttributes.VersionNumber).PadLeft(4, "0") & "].")
+                                        Log.logMsg(TraceLevel.Always, "HID: FCx interface board detected VID[" & Hex(VENDOR_ID).PadLeft(4, "0") & "] PID[" & Hex(thisProductId).PadLeft(4, "0") & "][" & Hex(MyHid.DeviceAttributes.VersionNumber).PadLeft(4, "0") & "].")
                                     End If
                                 Next
                                 If Not myDeviceDetected Then hidHandle.Close()

@@ -28,7 +28,7 @@ Public Class frmConnectCounter
         AddHandler comm.ThreadDataFrequency, AddressOf Me.myThreadDataFrequency
 
         'prelevo i valori dal registro
-        myDelay = reg.registryRead("ComPort", "DelayTime", 25)
+        myDelay = reg.registryRead("ComPort", "DelayTime", CMD_DELAY_TIME)
         Log.logMsg(MessageType.Normal, "CON: waiting time after CMD [" & myDelay.ToString & "]mS.")
 
         ' Connecting from a timer lets Load finish and the form appear before the blocking search

@@ -55,7 +55,7 @@ Public Class frmMain
         updateRegistry()
 
         '-- setting debug log file name
-        debugLogFileName = registryRead("Main", "DebugLogPath", getdataDir) + "\" + "FCxDebug.log"
+        debugLogFileName = registryRead("Main", "DebugLogPath", getdataDir) + "\" + DEBUG_LOG_FILENAME
         '-- show Log Form
         If flagDebug And registryRead("Main", "EnableDebugLog", False) Then
             frmLog.Show()
@@ -79,7 +79,7 @@ Public Class frmMain
         If frmConnectCounter.status = onLineStatus.onLine Then
             setOnLineLed(onLineStatus.onLine)
             enableButtons(True)
-            frmConnectCounter.startContinuosRxData(500)
+            frmConnectCounter.startContinuosRxData(DATA_COLLECT)
             logMsg(MessageType.Normal, "FCx: interface [" & frmConnectCounter.boardDesc & "] CONNECTED.")
         Else
             setOnLineLed(onLineStatus.offLine)
@@ -251,7 +251,7 @@ Public Class frmMain
 
         '-- calculate value for the channel frequency
         '-- and the format used for the output on displays
-        txtFrequency = Format(copyFrequency, "###,###,##0")
+        txtFrequency = Format(copyFrequency, format_freq)
 
         ' Only modes 0 to 4 are handled. Any other mode leaves the labels unchanged and
         ' channelFreq at 0.
@@ -296,7 +296,7 @@ Public Class frmMain
         '-- inform to the button if an update is required
         Call updateButtons(channelFreq)
         '-- copyFrequency offset to the VFO selected
-        If Not freqOffset(channelFreq) = 0 Then gbChannel.Text &= "[Offset " & Format(freqOffset(channelFreq), "###,###,##0") & "] "
+        If Not freqOffset(channelFreq) = 0 Then gbChannel.Text &= "[Offset " & Format(freqOffset(channelFreq), format_freq) & "] "
 
         '-- voltage value calibration value
         If typeVolt = 4 Then
@@ -313,7 +313,7 @@ Public Class frmMain
             Case 0
                 lblVoltMode.Text = "dBm"
                 ' Truncate cuts toward zero, so -12.37 dBm shows as -12.3, not -12.4.
-                lblVin.Text = Format(Math.Truncate(calValue * 10) / 10, "#0.0")
+                lblVin.Text = Format(Math.Truncate(calValue * 10) / 10, format_dB)
             Case 1
                 lblVoltMode.Text = "Vpeak"
                 lblVin.Text = Format(calValue, "#0.000")
@@ -542,7 +542,7 @@ Public Class frmMain
                                 If frmConnectCounter.status = onLineStatus.onLine Then
                                     setOnLineLed(onLineStatus.onLine)
                                     enableButtons(True)
-                                    frmConnectCounter.startContinuosRxData(500)
+                                    frmConnectCounter.startContinuosRxData(DATA_COLLECT)
                                     logMsg(MessageType.Normal, "MAIN: force to restore view.")
                                     logTitle("Restore Connection executed")
                                 Else

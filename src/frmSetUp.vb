@@ -61,7 +61,7 @@ Public Class frmSetUp
         Me.BackgroundImageLayout = ImageLayout.Center
 
         ' ************************************************************************** read counter status and LCD debug mode
-        nudDataCollect.Value = CDec(registryRead("UsbPort", "DataCollect", 500))
+        nudDataCollect.Value = CDec(registryRead("UsbPort", "DataCollect", DATA_COLLECT))
         chbAutoConnect.Checked = CBool(registryRead("UsbPort", "AutoConnect", True))
         ckbDebug.Checked = CBool(registryRead("Main", "Debug", False))
 
@@ -116,10 +116,10 @@ Public Class frmSetUp
             btn.UseColumnTextForButtonValue = True
 
             ' Data columns
-            addColumn(COL_FREQ, "###,###,##0", 90, True)
+            addColumn(COL_FREQ, format_freq, 90, True)
             ' This overrides the Single type set by addColumn, so frequencies hold whole numbers.
             .Columns(COL_FREQ).ValueType = GetType(Integer)
-            addColumn(COL_0DB, "#0.00", 80, True)
+            addColumn(COL_0DB, format_dB2, 80, True)
             addColumn(COL_STATUS, " ", 70, False)
             addColumn(COL_SLOPE, "#0.000000", 80, False)
             addColumn(COL_OFFSET, "#0.0000", 80, False)
@@ -270,7 +270,7 @@ Public Class frmSetUp
             nudHFMin.Value = freqHFmin / 1000
             Log.logMsg(MessageType.Normal, "FCx: Read FreqAutorange HF Min [" & freqHFmin.ToString & "].")
         Catch ex As Exception
-            nudHFMin.Value = 100
+            nudHFMin.Value = HFMinAUTO_DEFAULT
             Log.logMsg(MessageType.Warning, "FCx: Wrong FreqAutorange HF Min [" & freqHFmin.ToString & "].")
         End Try
 
@@ -279,7 +279,7 @@ Public Class frmSetUp
             nudHFMax.Value = freqHFmax / 1000
             Log.logMsg(MessageType.Normal, "FCx: Read FreqAutorange HF Max [" & freqHFmax.ToString & "].")
         Catch ex As Exception
-            nudHFMax.Value = 55000
+            nudHFMax.Value = HFMaxAUTO_DEFAULT
             Log.logMsg(MessageType.Warning, "FCx: Wrong FreqAutorange HF Max [" & freqHFmax.ToString & "].")
         End Try
 
@@ -288,7 +288,7 @@ Public Class frmSetUp
             nudVHFMin.Value = freqVHFmin / 1000
             Log.logMsg(MessageType.Normal, "FCx: Read FreqAutorange VHF Min [" & freqVHFmin.ToString & "].")
         Catch ex As Exception
-            nudVHFMin.Value = 50000
+            nudVHFMin.Value = VHFMinAUTO_DEFAULT
             Log.logMsg(MessageType.Warning, "FCx: Wrong FreqAutorange VHF Min [" & freqVHFmin.ToString & "].")
         End Try
 
@@ -296,7 +296,7 @@ Public Class frmSetUp
         readOffsetTable()
 
         ' restart CONTinuos READING mode 
-        frmConnectCounter.startContinuosRxData(500)
+        frmConnectCounter.startContinuosRxData(DATA_COLLECT)
 
     End Sub
 
@@ -398,7 +398,7 @@ Public Class frmSetUp
         frmConnectCounter.sendBuffer(CMD_SendFreqAutorange, BufferLessSig)
 
         ' restart CONTinuos READING mode 
-        frmConnectCounter.startContinuosRxData(500)
+        frmConnectCounter.startContinuosRxData(DATA_COLLECT)
 
         ' update freqOffset in mainForm
         frmMain.getOffset()
@@ -464,7 +464,7 @@ Public Class frmSetUp
             With DataGridView1
                 ' Values are positional and must follow the column order built in frmSetUp_Load:
                 ' button, frequency, 0dB, status, slope, offset.
-                .Rows.Add("", freqOffset, Format(offset, "#0.00"), " ", slope, VoltOffset)
+                .Rows.Add("", freqOffset, Format(offset, format_dB2), " ", slope, VoltOffset)
             End With
 
             ' ************************************************************************** Log Message
@@ -476,7 +476,7 @@ Public Class frmSetUp
 
         Me.Refresh()
         ' restart CONTinuos READING mode 
-        frmConnectCounter.startContinuosRxData(500)
+        frmConnectCounter.startContinuosRxData(DATA_COLLECT)
     End Sub
 
     Private Sub writeOffsetTable(ByRef memNumber As Short, _
@@ -526,7 +526,7 @@ Public Class frmSetUp
         End Try
 
         ' restart CONTinuos READING mode 
-        frmConnectCounter.startContinuosRxData(500)
+        frmConnectCounter.startContinuosRxData(DATA_COLLECT)
     End Sub
 
     Private Sub updateSlopeOffset()
@@ -792,7 +792,7 @@ Public Class frmSetUp
     End Sub
 
     Private Sub btnGateTimeClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGateTimeClear.Click
-        ' The values reset to 0 even offline. Only a connected boardType 6 gets -1 and -20, sent
+        ' The values reset to 0 even offline. Only a connected FC5 board gets -1 and -20, sent
         ' as 4 and 30.
         nudTmrAdj1.Value = 0
         nudTmrAdj2.Value = 0
@@ -801,7 +801,7 @@ Public Class frmSetUp
             Exit Sub
         End If
 
-        If frmConnectCounter.boardType = 6 Then
+        If frmConnectCounter.boardType = FC_Type.FC5 Then
             nudTmrAdj1.Value = -1
             nudTmrAdj2.Value = -20
         End If
@@ -869,7 +869,7 @@ Public Class frmSetUp
         For row = offsetTableStart To CShort(offsetTableRow)
             With DataGridView1
                 .Rows.Add("", offsetTableDefaultFreq(CInt(row)), _
-                          Format(CSng(offsetTableDefaultDb(CInt(row))), "#0.00"), "default", 0, 0)
+                          Format(CSng(offsetTableDefaultDb(CInt(row))), format_dB2), "default", 0, 0)
             End With
         Next
 
@@ -889,10 +889,10 @@ Public Class frmSetUp
 
     Private Sub btnAutorangeDefault_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAutorangeDefault.Click
 
-        nudHFMin.Value = 100
-        nudHFMax.Value = 55000
+        nudHFMin.Value = HFMinAUTO_DEFAULT
+        nudHFMax.Value = HFMaxAUTO_DEFAULT
 
-        nudVHFMin.Value = 50000
+        nudVHFMin.Value = VHFMinAUTO_DEFAULT
 
     End Sub
 
@@ -942,7 +942,7 @@ Public Class frmSetUp
             ' ************************************************************************** Datagrid
             DataGridView1.Rows(memNumber).Cells(COL_STATUS).Value = "read"
             DataGridView1.Rows(memNumber).Cells(COL_FREQ).Value = freqOffset
-            DataGridView1.Rows(memNumber).Cells(COL_0DB).Value = Format(-1 * level0, "#0.00")
+            DataGridView1.Rows(memNumber).Cells(COL_0DB).Value = Format(-1 * level0, format_dB2)
 
             ' Slope and offset are zeroed because they no longer match the new point until the
             ' table is recalculated.
