@@ -602,24 +602,24 @@ Public Class frmSetUp
         registryWrite("Main", "DebugLogPath", CStr(txtLogPath.Text))
 
         ' ************************************************************************** Appearence
-        registryWrite(COL_STATUS, "FreqFont", lblFontFreq.Font.Name & ";" & lblFontFreq.Font.Size.ToString & ";" & _
+        registryWrite("Status", "FreqFont", lblFontFreq.Font.Name & ";" & lblFontFreq.Font.Size.ToString & ";" & _
                       (Val(lblFontFreq.Font.Style)).ToString)
-        registryWrite(COL_STATUS, "FreqColor", lblFontFreq.ForeColor.ToArgb)
+        registryWrite("Status", "FreqColor", lblFontFreq.ForeColor.ToArgb)
         '*************************
-        registryWrite(COL_STATUS, "VoltFont", lblFontVolt.Font.Name & ";" & lblFontVolt.Font.Size.ToString & ";" & _
+        registryWrite("Status", "VoltFont", lblFontVolt.Font.Name & ";" & lblFontVolt.Font.Size.ToString & ";" & _
                       (Val(lblFontVolt.Font.Style)).ToString)
-        registryWrite(COL_STATUS, "VoltColor", lblFontVolt.ForeColor.ToArgb)
+        registryWrite("Status", "VoltColor", lblFontVolt.ForeColor.ToArgb)
         ' One back colour is stored. btnBackColor always sets it on both the frequency and volt
         ' labels.
-        registryWrite(COL_STATUS, "BackColor", lblFontVolt.BackColor.ToArgb)
+        registryWrite("Status", "BackColor", lblFontVolt.BackColor.ToArgb)
         '*************************
-        registryWrite(COL_STATUS, "ChannelFont", lblChannel.Font.Name & ";" & lblChannel.Font.Size.ToString & ";" & _
+        registryWrite("Status", "ChannelFont", lblChannel.Font.Name & ";" & lblChannel.Font.Size.ToString & ";" & _
                       (Val(lblChannel.Font.Style)).ToString)
-        registryWrite(COL_STATUS, "ChannelColor", lblChannel.ForeColor.ToArgb)
+        registryWrite("Status", "ChannelColor", lblChannel.ForeColor.ToArgb)
         '*************************
-        registryWrite(COL_STATUS, "VoltModeFont", lblVoltMode.Font.Name & ";" & lblVoltMode.Font.Size.ToString & ";" & _
+        registryWrite("Status", "VoltModeFont", lblVoltMode.Font.Name & ";" & lblVoltMode.Font.Size.ToString & ";" & _
                       (Val(lblVoltMode.Font.Style)).ToString)
-        registryWrite(COL_STATUS, "VoltModeColor", lblVoltMode.ForeColor.ToArgb)
+        registryWrite("Status", "VoltModeColor", lblVoltMode.ForeColor.ToArgb)
 
         ' ************************************************************************** Update and restart
         updateAdjData()
