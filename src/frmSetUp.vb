@@ -409,10 +409,10 @@ Public Class frmSetUp
         Dim buffer(4) As Byte ' buffer byte
         Dim req(0) As Byte ' buffer byte
         Dim row As Short
-        Dim freqOffset As Integer
+        Dim freq As Integer
         Dim slope As Single
+        Dim dB0 As Single
         Dim offset As Single
-        Dim VoltOffset As Single
 
         If frmConnectCounter.status <> onLineStatus.onLine Then
             Log.logMsg(MessageType.Normal, "FCx: OFFLINE Failed to read OffsetTable")
@@ -437,17 +437,17 @@ Public Class frmSetUp
             buffer = frmConnectCounter.receiveBuffer(22)
 
             Try
-                freqOffset = BitConverter.ToInt32(buffer, boardOffset + 1)
+                freq = BitConverter.ToInt32(buffer, boardOffset + 1)
             Catch
-                freqOffset = 0
+                freq = 0
             End Try
 
             Try
                 ' Scaling on the wire: 0dB * 1000, slope * 1,000,000, offset * 10000. These must
                 ' match writeOffsetTable. Example: -4.16 dB is sent as -4160.
-                offset = CSng(BitConverter.ToInt32(buffer, boardOffset + 5) / 1000)
+                dB0 = CSng(BitConverter.ToInt32(buffer, boardOffset + 5) / 1000)
             Catch ex As Exception
-                offset = 0
+                dB0 = 0
             End Try
 
             Try
@@ -457,20 +457,20 @@ Public Class frmSetUp
             End Try
 
             Try
-                VoltOffset = CSng(BitConverter.ToInt32(buffer, boardOffset + 13) / 10000)
+                offset = CSng(BitConverter.ToInt32(buffer, boardOffset + 13) / 10000)
             Catch ex As Exception
-                VoltOffset = 0
+                offset = 0
             End Try
             With DataGridView1
                 ' Values are positional and must follow the column order built in frmSetUp_Load:
                 ' button, frequency, 0dB, status, slope, offset.
-                .Rows.Add("", freqOffset, Format(offset, format_dB2), " ", slope, VoltOffset)
+                .Rows.Add("", freq, Format(dB0, format_dB2), " ", slope, offset)
             End With
 
             ' ************************************************************************** Log Message
-            Log.logMsg(MessageType.Normal, "FCx: Read OffsetTable [" & row.ToString & "][" & freqOffset.ToString & _
-                       "] dB0[" & offset.ToString & "] slope[" & Format(slope, "#0.000000") & _
-                       "] offset[" & Format(VoltOffset, "#0.0000") & "].")
+            Log.logMsg(MessageType.Normal, "FCx: Read OffsetTable [" & row.ToString & "][" & freq.ToString & _
+                       "] dB0[" & dB0.ToString & "] slope[" & Format(slope, "#0.000000") & _
+                       "] offset[" & Format(offset, "#0.0000") & "].")
             System.Threading.Thread.Sleep(100)
         Next
 
@@ -480,10 +480,10 @@ Public Class frmSetUp
     End Sub
 
     Private Sub writeOffsetTable(ByRef memNumber As Short, _
-                                 ByRef freqOffset As Integer, _
-                                 ByRef VoltOffset As Single, _
-                                 ByRef slopeDb As Single, _
-                                 ByRef offsetDb As Single)
+                                 ByRef freq As Integer, _
+                                 ByRef dB0 As Single, _
+                                 ByRef slope As Single, _
+                                 ByRef offset As Single)
         ' The frame is 18 bytes: the slot index at 0, then four Int32 values at 1, 5, 9 and 13.
         Dim Buffer(17) As Byte
         Dim ConvBuf(4) As Byte
@@ -500,29 +500,29 @@ Public Class frmSetUp
             ' memNumber must fit in a byte, or CByte throws. Any exception here is logged and the
             ' frame is not sent.
             Buffer(0) = CByte(memNumber)
-            ConvBuf = BitConverter.GetBytes(CInt(freqOffset))
+            ConvBuf = BitConverter.GetBytes(CInt(freq))
             Array.ConstrainedCopy(ConvBuf, 0, Buffer, 1, 4)
 
             ' CInt rounds rather than truncates, so a Single such as -4159.9998 still becomes
             ' -4160.
-            ConvBuf = BitConverter.GetBytes(CInt(VoltOffset * 1000))
+            ConvBuf = BitConverter.GetBytes(CInt(dB0 * 1000))
             Array.ConstrainedCopy(ConvBuf, 0, Buffer, 5, 4)
 
-            ConvBuf = BitConverter.GetBytes(CInt(slopeDb * 1000000))
+            ConvBuf = BitConverter.GetBytes(CInt(slope * 1000000))
             Array.ConstrainedCopy(ConvBuf, 0, Buffer, 9, 4)
 
-            ConvBuf = BitConverter.GetBytes(CInt(offsetDb * 10000))
+            ConvBuf = BitConverter.GetBytes(CInt(offset * 10000))
             Array.ConstrainedCopy(ConvBuf, 0, Buffer, 13, 4)
 
             frmConnectCounter.sendBuffer(CMD_SendOffsetTable, Buffer)
 
-            Log.logMsg(MessageType.Normal, "FCx: Write OffsetTable [" & memNumber.ToString & "][" & freqOffset.ToString & _
-                       "] dB0[" & VoltOffset.ToString & "] slope[" & Format(slopeDb, "#0.000000") & _
-                       "] offset[" & Format(offsetDb, "#0.0000") & "].")
+            Log.logMsg(MessageType.Normal, "FCx: Write OffsetTable [" & memNumber.ToString & "][" & freq.ToString & _
+                       "] dB0[" & dB0.ToString & "] slope[" & Format(slope, "#0.000000") & _
+                       "] offset[" & Format(offset, "#0.0000") & "].")
         Catch ex As Exception
-            Log.logMsg(MessageType.Error, "FCx: ERROR Write OffsetTable [" & memNumber.ToString & "][" & freqOffset.ToString & _
-                       "] dB0[" & VoltOffset.ToString & "] slope[" & Format(slopeDb, "#0.000000") & _
-                       "] offset[" & Format(offsetDb, "#0.0000") & "].")
+            Log.logMsg(MessageType.Error, "FCx: ERROR Write OffsetTable [" & memNumber.ToString & "][" & freq.ToString & _
+                       "] dB0[" & dB0.ToString & "] slope[" & Format(slope, "#0.000000") & _
+                       "] offset[" & Format(offset, "#0.0000") & "].")
         End Try
 
         ' restart CONTinuos READING mode 
@@ -907,7 +907,7 @@ Public Class frmSetUp
 
     Private Sub DataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         Dim buffer(20) As Byte ' buffer byte
-        Dim freqOffset As Integer
+        Dim freq As Integer
         Dim sample As Integer
         Dim level0 As Single
 
@@ -919,7 +919,7 @@ Public Class frmSetUp
             buffer = frmConnectCounter.sendAndReceiveBuffer(CMD_ReadData, 19)
             ' This reply is read at fixed index 4, not at boardOffset. The Hz value is divided to
             ' kHz and CInt rounds it to a whole number.
-            freqOffset = CInt(BitConverter.ToInt32(buffer, 4) / 1000)
+            freq = CInt(BitConverter.ToInt32(buffer, 4) / 1000)
 
             ' The sample is 16 bits, with byte 16 low and byte 17 high. Example: sample 900 gives
             ' 900 * 2.44379 / 25 - 80 = 7.98.
@@ -936,12 +936,12 @@ Public Class frmSetUp
             If level0 < -10 Then level0 = -10
 
             ' ************************************************************************** Log Message
-            Log.logMsg(MessageType.Normal, "FCx: Read 0dBOffset [" & memNumber.ToString & "][" & freqOffset.ToString _
+            Log.logMsg(MessageType.Normal, "FCx: Read 0dBOffset [" & memNumber.ToString & "][" & freq.ToString _
                        & "] [" & level0.ToString & "].")
 
             ' ************************************************************************** Datagrid
             DataGridView1.Rows(memNumber).Cells(COL_STATUS).Value = "read"
-            DataGridView1.Rows(memNumber).Cells(COL_FREQ).Value = freqOffset
+            DataGridView1.Rows(memNumber).Cells(COL_FREQ).Value = freq
             DataGridView1.Rows(memNumber).Cells(COL_0DB).Value = Format(-1 * level0, format_dB2)
 
             ' Slope and offset are zeroed because they no longer match the new point until the
