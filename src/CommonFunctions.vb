@@ -28,7 +28,7 @@ Module CommonFunctions
     '-------------------------
     'que tal es el enlace
 
-    Public flagAliveMsg As Boolean = "False"
+    Public flagAliveMsg As Boolean = False
     Public TX_TIME As Integer = 0
 
     Public fondoScalaVolt As Single = 2.5
@@ -111,7 +111,7 @@ Module CommonFunctions
         Dim commandString As String
         commandString = "0000000000"
 
-        Mid(commandString, flagNumber, 1) = CUInt(Convert.ToUInt16(value))
+        Mid(commandString, flagNumber, 1) = Convert.ToUInt16(value)
         frmConnectCounter.sendCMD(CMD_Debug & commandString & vbCr)
     End Sub
 
@@ -128,7 +128,7 @@ Module CommonFunctions
         Dim coefR As Single
 
         coefR = (1 - swr) / (1 + swr)
-        SwrToDb = Format(CDbl(20 * Math.Log10(Math.Abs(coefR))), format_dB)
+        SwrToDb = Format(20 * Math.Log10(Math.Abs(coefR)), format_dB)
     End Function
 
     Function SwrToZ(ByVal swr As Single) As String

@@ -153,7 +153,6 @@ Public Class SerialHID : Inherits SerialBaseClass
         Try
             success = False
             If hidHandle.IsInvalid = False Then
-                success = False
                 If (MyHid.Capabilities.InputReportByteLength > 0) Then
                     Array.Resize(buffer, MyHid.Capabilities.InputReportByteLength)    'Set the size of the Input report buffer.
                     If UseControlTransfersOnly Then
@@ -164,8 +163,7 @@ Public Class SerialHID : Inherits SerialBaseClass
                         ' CR.
                         tmrReadTimeout.Start()
                         If (fileStreamdevicedata.CanRead) Then
-                            If async Then
-                            Else
+                            If Not async Then
                                 fileStreamdevicedata.Read(buffer, 0, buffer.Length)
                                 transferInProgress = False
                                 readTimeoutRetry = 0               'reset read timeout
@@ -204,8 +202,7 @@ Public Class SerialHID : Inherits SerialBaseClass
         Dim [try] As Integer
         Log.logMsg(TraceLevel.Info, "HID: SendACK [" & msg & "].")
         For [try] = 1 To RETRY_MAX
-            If Not SendOutputReports(StrToByteArray(msg)) Then
-            Else
+            If SendOutputReports(StrToByteArray(msg)) Then
                 System.Threading.Thread.Sleep(MY_DELAY)
                 myMsg = BufferToMsg(ReadInputReports(False))
                 If myMsg = ":ACK " Then
@@ -242,7 +239,6 @@ Public Class SerialHID : Inherits SerialBaseClass
     End Function
 
     Public Overrides Function comSendCMD(ByVal msg As String) As Boolean
-        Dim myMsg As String = ""
         Dim [try] As Integer
         ' The sync command ':' + CR is not logged.
         If msg <> CMD_SYNC Then

@@ -86,13 +86,12 @@ Public Class frmConnectCounter
                 Log.logMsg(MessageType.Normal, "CON: *** NO board FOUND ***.")
                 descrFW = ""
                 ' Reports status "3" through Raise when no board is found.
-                myThreadConnectionLost(Me, CStr(3))
+                myThreadConnectionLost(Me, "3")
             End If
         Catch ex As Exception
             myStatus = onLineStatus.offLine
             Log.logMsg(MessageType.Normal, "CON: testHid exception [" & ex.Message & "].")
             descrFW = "(v01.01)"
-            myStatus = onLineStatus.offLine
         End Try
         Return False
     End Function

@@ -245,9 +245,9 @@ Public Class frmMain
         Dim calValue As Single = System.BitConverter.ToInt32(bufferRX, 8)
 
         calValue /= 1000
-        mode = Val(bufferRX(12))
-        typeVolt = Val(bufferRX(13))
-        valFrequency = Val(bufferRX(17)) * 256 + Val(bufferRX(16))
+        mode = bufferRX(12)
+        typeVolt = bufferRX(13)
+        valFrequency = bufferRX(17) * 256 + bufferRX(16)
 
         '-- calculate value for the channel frequency
         '-- and the format used for the output on displays

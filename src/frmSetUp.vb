@@ -227,8 +227,8 @@ Public Class frmSetUp
         ' read GateTimeAdjust and FineAdjust (0-255) value
         buffer = frmConnectCounter.sendAndReceiveBuffer(CMD_ReadGateTimeAdj, 7)
         ' boardOffset skips the board-specific lead bytes. The two values follow it.
-        GateTimeAdjust = CInt(buffer(boardOffset + 1))
-        FineAdjust = CInt(buffer(boardOffset + 2))
+        GateTimeAdjust = buffer(boardOffset + 1)
+        FineAdjust = buffer(boardOffset + 2)
 
         ' The device stores the gate values with a bias of +5 and +50, so the UI ranges of -5..5
         ' and -50..50 map to bytes 0..10 and 0..100. Example: byte 4 shows as -1.
@@ -324,7 +324,6 @@ Public Class frmSetUp
             offset = CSng(DataGridView1.Rows(row).Cells(COL_OFFSET).Value)
             ' The grid row plus offsetTableStart gives the device slot.
             writeOffsetTable(CShort(row + offsetTableStart), CInt(freq), dB0, slope, offset)
-            freq = CInt(freq)
             DataGridView1.Rows(row).Cells(COL_STATUS).Value = "updated"
         Next row
 
@@ -431,7 +430,7 @@ Public Class frmSetUp
         ' Slots offsetTableStart..offsetTableRow inclusive, which is 16 with the values set in
         ' Load. Each is requested by index and answered with 22 bytes. The 100 ms pause per slot
         ' makes a full read take at least 1.6 s.
-        For row = offsetTableStart To CShort(offsetTableRow)
+        For row = offsetTableStart To offsetTableRow
             req(0) = CByte(row)
             frmConnectCounter.sendBuffer(CMD_ReadOffsetTable, req)
             buffer = frmConnectCounter.receiveBuffer(22)
@@ -500,7 +499,7 @@ Public Class frmSetUp
             ' memNumber must fit in a byte, or CByte throws. Any exception here is logged and the
             ' frame is not sent.
             Buffer(0) = CByte(memNumber)
-            ConvBuf = BitConverter.GetBytes(CInt(freq))
+            ConvBuf = BitConverter.GetBytes(freq)
             Array.ConstrainedCopy(ConvBuf, 0, Buffer, 1, 4)
 
             ' CInt rounds rather than truncates, so a Single such as -4159.9998 still becomes
@@ -553,7 +552,7 @@ Public Class frmSetUp
         DataGridView1.Rows(0).Cells(COL_OFFSET).Value = DataGridView1.Rows(0).Cells(COL_0DB).Value
         DataGridView1.Rows(0).Cells(COL_STATUS).Value = "ok"
 
-        For row = 0 To CShort(offsetTableRow - 1)
+        For row = 0 To offsetTableRow - 1
             ' nel ciclo For in realtà faccio due passate per 
             ' aggiornare due righe alla volta della DataGridView1. 
             ' Ad ogni for vengono fissati due punti f1 f2 
@@ -599,7 +598,7 @@ Public Class frmSetUp
         registryWrite("Main", "Debug", ckbDebug.Checked)
 
         registryWrite("Main", "EnableDebugLog", cbEnableLog.Checked)
-        registryWrite("Main", "DebugLogPath", CStr(txtLogPath.Text))
+        registryWrite("Main", "DebugLogPath", txtLogPath.Text)
 
         ' ************************************************************************** Appearence
         registryWrite("Status", "FreqFont", lblFontFreq.Font.Name & ";" & lblFontFreq.Font.Size.ToString & ";" & _
@@ -851,7 +850,7 @@ Public Class frmSetUp
         Dim row As Short
 
         ' Clearing assumes all 16 rows are present and leaves the frequencies unchanged.
-        For row = 0 To CShort(offsetTableRow)
+        For row = 0 To offsetTableRow
             DataGridView1.Rows(row).Cells(COL_0DB).Value = 0
             DataGridView1.Rows(row).Cells(COL_SLOPE).Value = 0
             DataGridView1.Rows(row).Cells(COL_OFFSET).Value = 0
@@ -866,10 +865,10 @@ Public Class frmSetUp
 
         DataGridView1.Rows.Clear()
         ' Default rows carry slope and offset 0 until Update Signal Table recalculates them.
-        For row = offsetTableStart To CShort(offsetTableRow)
+        For row = offsetTableStart To offsetTableRow
             With DataGridView1
-                .Rows.Add("", offsetTableDefaultFreq(CInt(row)), _
-                          Format(CSng(offsetTableDefaultDb(CInt(row))), format_dB2), "default", 0, 0)
+                .Rows.Add("", offsetTableDefaultFreq(row), _
+                          Format(offsetTableDefaultDb(row), format_dB2), "default", 0, 0)
             End With
         Next
 
@@ -923,7 +922,7 @@ Public Class frmSetUp
 
             ' The sample is 16 bits, with byte 16 low and byte 17 high. Example: sample 900 gives
             ' 900 * 2.44379 / 25 - 80 = 7.98.
-            sample = CInt(Val(buffer(17)) * 256 + Val(buffer(16)))
+            sample = buffer(17) * 256 + buffer(16)
             level0 = CSng(Math.Round((sample * 2.44379 / 25) - 80, 2))
 
             ' ************************************************************************** Log Message
@@ -973,7 +972,7 @@ Public Class frmSetUp
     Private Sub DataGridView1_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles DataGridView1.DataError
         If e.Context <> DataGridViewDataErrorContexts.Commit OrElse DataGridView1.EditingControl Is Nothing OrElse endingEditAgain Then Exit Sub
         Dim cntrl As Control = DataGridView1.EditingControl
-        cntrl.Text = If(IsNumeric(cntrl.Text), CStr(Fix(CDbl(cntrl.Text))), CStr(0))
+        cntrl.Text = If(IsNumeric(cntrl.Text), CStr(Fix(CDbl(cntrl.Text))), "0")
         endingEditAgain = True
         Try
             DataGridView1.EndEdit()
@@ -994,7 +993,7 @@ Public Class frmSetUp
             If field.IsInEditMode Then
                 cntrl = DataGridView1.EditingControl
                 ' An empty cell becomes 0, and any non-numeric text becomes 0 below.
-                If cntrl.Text = "" Then cntrl.Text = CStr(0)
+                If cntrl.Text = "" Then cntrl.Text = "0"
 
                 If IsNumeric(cntrl.Text) Then
                     newVal = Convert.ToSingle(cntrl.Text)
@@ -1013,7 +1012,7 @@ Public Class frmSetUp
                     End Select
                     cntrl.Text = newVal.ToString
                 Else
-                    cntrl.Text = CStr(0)
+                    cntrl.Text = "0"
                 End If
                 checkedCellText = cntrl.Text
 
