@@ -382,7 +382,7 @@ Public Class frmConnectCounter
         btnContinue.Enabled = True
     End Sub
 
-    Private Sub btnContinue_Click1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnContinue.Click
+    Private Sub btnContinue_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnContinue.Click
         ' The form is only hidden, not closed. The status stays 0, so sendCMD_OnLine will refuse
         ' commands. Ending the dialog through DialogResult re-enables the main window under Mono too.
         DialogResult = DialogResult.Cancel
